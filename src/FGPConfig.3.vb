@@ -378,9 +378,9 @@ Partial Public Class FGPConfig
     Private Sub FillFieldsManagerType()
         'Manager type
         mblnUpdateField = False
-        ' Unknown is written back to the configuration as AuthorisedOfficial. As a result, only
+        ' Unspecified is written back to the configuration as AuthorisedOfficial. As a result, only
         ' the two cases below need handling. Any other value leaves the controls unchanged.
-        If mobjConfig.TypeOfManager = MEnums.EManagerType.Unknown Then mobjConfig.TypeOfManager = MEnums.EManagerType.AuthorisedOfficial
+        If mobjConfig.TypeOfManager = MEnums.EManagerType.Unspecified Then mobjConfig.TypeOfManager = MEnums.EManagerType.AuthorisedOfficial
         Select Case mobjConfig.TypeOfManager
             Case MEnums.EManagerType.AuthorisedOfficial
                 RadioBAuthOfficial.Checked = True
@@ -434,7 +434,7 @@ Partial Public Class FGPConfig
         ' The For loop steps through the enum's underlying integers from the first member named to
         ' the last. Any value outside that range is never offered in the drop-down. If a gap
         ' exists in the range, ToString of the undefined value adds its number as an item.
-        For enumCount = GPConfig.EHeaderDonations.Title To GPConfig.EHeaderDonations.PaymentType
+        For enumCount = GPConfig.EHeaderDonations.Title To GPConfig.EHeaderDonations.Ignore
             DGTBColTypeDonation.Items.Add(enumCount.ToString)
         Next
 

@@ -1018,19 +1018,6 @@ Class GPReaderConfig
         End With
     End Sub
 
-    Private Function IsValidCharityRef(ByVal strCharityRef As String) As Boolean
-        'Check charity no of format A1, A12345, DV123, DV12345
-
-        Static objRegEx As New Regex("[A-Z]{1,2}[0-9]{1,5}")
-        Dim objMC As Match
-
-        objMC = objRegEx.Match(strCharityRef)
-        ' The pattern has no anchors, so the whole string is compared with the matched part.
-        ' "DV12345" passes, but "DV12345X" matches only "DV12345" and fails, and so does "X1"
-        ' followed by six digits.
-        Return strCharityRef.Equals(objMC.Value)
-    End Function
-
 
     Private Sub Show_ErrorMessage(ByVal strMessage As String)
         ' Every message goes through here, so each one carries the CONFIG prefix and is counted. A
