@@ -31,6 +31,7 @@ Friend Class GPReaderOtherIncome
     Public Sub New(ByVal objConfig As GPConfig, ByVal objReclaim As CReclaim, ByVal objDataPersister As CDataPersister)
         mobjConfig = objConfig
         mobjReclaim = objReclaim
+        mobjDataPersister = objDataPersister
         ' Every accepted row goes into the first reclaim period, so the reclaim must already hold
         ' at least one period.
         mobjReclaimPeriod = objReclaim.ListOfReclaimPeriod(0)

@@ -28,6 +28,7 @@ Friend Class GPReaderSmallDonations
     Public Sub New(ByVal objConfig As GPConfig, ByVal objReclaim As CReclaim, ByVal objDataPersister As CDataPersister)
         mobjConfig = objConfig
         mobjReclaim = objReclaim
+        mobjDataPersister = objDataPersister
         mobjReclaimPeriod = objReclaim.ListOfReclaimPeriod(0)
         maenmColumnHeader = mobjConfig.ListOfHeaderSmallDonations.ToArray
         mdtmReclaimDate = mobjConfig.DateReclaim

@@ -1,0 +1,94 @@
+Imports Xunit
+
+Public Class ReaderTests
+
+    <Fact>
+    Public Sub OtherIncomeRowsAreReadOrRejectedWithReasons()
+        Dim objConfig As GPConfig = ReadDefaultConfig()
+        Dim objPersister As New CDataPersister
+        Dim objReclaim As CReclaim = NewReclaim(objPersister)
+        objConfig.IsFirstRowHeaderOtherIncome = True
+        Dim strFile As String = WriteExtract("income", "Ref,Payer,Date,Gross,Tax",
+            "1,Bank plc," & DaysAgo(10) & ",100.00,20.00",
+            "2,Bank plc," & DaysAgo(10) & ",abc,20",
+            "3,," & DaysAgo(10) & ",100,20",
+            "4,Fund," & DaysAgo(-1) & ",100,20",
+            "5,Fund," & Date.Today.AddYears(-6).ToString("yyyy-MM-dd") & ",100,20")
+
+        Dim objReader As New GPReaderOtherIncome(objConfig, objReclaim, objPersister)
+        objReader.CreateReclaimFrom(strFile)
+
+        Dim objIncome As COtherIncomeData = objReclaim.ListOfReclaimPeriod(0).ListOfOtherIncome.Single.Data
+        Assert.Equal(("Bank plc", 100D, 20D), (objIncome.NamePayer, objIncome.AmountGross, objIncome.AmountTaxDeducted))
+        Assert.Equal(4, objReader.CountFailedLines)
+        Dim astrFailed() As String = FailedLines(objConfig, "income")
+        Assert.Equal("Ref,Payer,Date,Gross,Tax", astrFailed(0))
+        Assert.EndsWith(",gross amount is not a number", astrFailed(1))
+        Assert.EndsWith(",no payer", astrFailed(2))
+        Assert.Contains(",date is after the reclaim date", astrFailed(3))
+        Assert.EndsWith(",date more than 5 years ago", astrFailed(4))
+    End Sub
+
+    <Fact>
+    Public Sub SmallDonationsGoToTheCharityOrABuildingWithinTheLimits()
+        Dim objConfig As GPConfig = ReadDefaultConfig()
+        Dim objPersister As New CDataPersister
+        Dim objReclaim As CReclaim = NewReclaim(objPersister)
+        Dim strFile As String = WriteExtract("gasds",
+            "1,,,,500.00," & DaysAgo(10),
+            "2,Village Hall,1 High St,ab12cd,300," & DaysAgo(10),
+            "3,Village Hall,,AB1 2CD,300," & DaysAgo(10),
+            "4,,,,6000," & DaysAgo(10),
+            "5,,,,100,2013-01-01")
+
+        Dim objReader As New GPReaderSmallDonations(objConfig, objReclaim, objPersister)
+        objReader.CreateReclaimFrom(strFile)
+
+        Dim lstDonations As List(Of CSmallDonations) = objReclaim.ListOfReclaimPeriod(0).ListOfSmallDonations
+        Assert.Equal(2, lstDonations.Count)
+        Assert.Equal(MEnums.ESmallDonationSource.MainCharity, lstDonations(0).Data.TypeOfDonationSource)
+        Assert.Equal(500D, lstDonations(0).Data.AmountDonation)
+        Assert.Equal(MEnums.ESmallDonationSource.CommunityBuilding, lstDonations(1).Data.TypeOfDonationSource)
+        Assert.Equal("AB1 2CD", lstDonations(1).ObjectCommunityBuilding.Data.AddressPostCode)
+        Assert.Equal(3, objReader.CountFailedLines)
+        Dim astrFailed() As String = FailedLines(objConfig, "gasds")
+        Assert.EndsWith(",first line of address required", astrFailed(0))
+        Assert.EndsWith(",donations total exceed limit (5000.00)", astrFailed(1))
+        Assert.Contains(",date is before ", astrFailed(2))
+    End Sub
+
+    <Fact>
+    Public Sub ConnectedCharitiesJoinTheCharity()
+        Dim objConfig As GPConfig = ReadDefaultConfig()
+        Dim objPersister As New CDataPersister
+        Dim objCharity As New CCharity(objPersister)
+        Dim strFile As String = WriteExtract("connected", "1,Other Charity,ab 12345", "2,Bad Ref Charity,12AB", "3,,AB123")
+
+        Dim objReader As New GPReaderConnectedCharity(objConfig, objCharity, objPersister)
+        objReader.CreateReclaimFrom(strFile)
+
+        Assert.Equal("AB12345", objCharity.ListOfConnectedCharity.Single.Data.RefConnectedCharity)
+        Assert.Equal(2, objReader.CountFailedLines)
+        Assert.Equal({"2,Bad Ref Charity,12AB,invalid HMRC charity reference", "3,,AB123,no charity name"}, FailedLines(objConfig, "connected"))
+    End Sub
+
+    <Fact>
+    Public Sub TheFirstGoodOverclaimRowSetsTheReclaimAndNeedsAnExplanation()
+        Dim objConfig As GPConfig = ReadDefaultConfig()
+        Dim objPersister As New CDataPersister
+        Dim objReclaim As CReclaim = NewReclaim(objPersister)
+        objConfig.IsFirstRowHeaderOverclaim = True
+        Dim strFile As String = WriteExtract("overclaim", "Main,GASDS,Reason", "0,0,none", "50,,", "50.00,10.00,Gift Aid claimed twice", "5,5,again")
+
+        Dim objReader As New GPReaderOverclaimAdjust(objConfig, objReclaim, objPersister)
+        objReader.CreateReclaimFrom(strFile)
+
+        Assert.Equal(50D, objReclaim.Data.AmountOverclaimAdjustmentMain)
+        Assert.Equal(10D, objReclaim.Data.AmountOverclaimAdjustmentGASDS)
+        Assert.Equal("Gift Aid claimed twice", objReclaim.ObjectNote.Data.TextNote)
+        Assert.Equal(3, objReader.CountFailedLines)
+        Assert.Equal({"Main,GASDS,Reason", "0,0,none,no overclaim amount", "50,,,no information given about the overclaim",
+                      "5,5,again,only one line expected"}, FailedLines(objConfig, "overclaim"))
+    End Sub
+
+End Class
