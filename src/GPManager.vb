@@ -334,7 +334,7 @@ Friend Class GPManager
 					' value.
 					Case MEnums.ESchemaVersion.Unspecified ' use the system date to determine schema version
 						enmGatewaySchema = TypeOfSchemaVersionFromSystemDate()
-					Case MEnums.ESchemaVersion.V2008v1, MEnums.ESchemaVersion.V2013v2	' take whatever we've got from the config
+					Case MEnums.ESchemaVersion.Version1_20130406, MEnums.ESchemaVersion.Version2_20150406	' take whatever we've got from the config
 						enmGatewaySchema  = mobjConfig.TypeOfSchemaVersion
 				end Select
 				objXMLCreator = New CGatewayCreateMessage( mobjConfig.TypeOfGatewayEndpoint, enmGatewaySchema , objGatewayAuthentication )
