@@ -1,5 +1,3 @@
-Imports Xunit
-
 Public Class ReaderTests
 
     <Fact>
@@ -89,6 +87,44 @@ Public Class ReaderTests
         Assert.Equal(3, objReader.CountFailedLines)
         Assert.Equal({"Main,GASDS,Reason", "0,0,none,no overclaim amount", "50,,,no information given about the overclaim",
                       "5,5,again,only one line expected"}, FailedLines(objConfig, "overclaim"))
+    End Sub
+
+
+    <Fact>
+    Public Sub DonationsAreCheckedAndBFPOPostcodesMapped()
+        Dim objConfig As GPConfig = ReadDefaultConfig()
+        Dim objPersister As New CDataPersister
+        Dim objReclaim As CReclaim = NewReclaim(objPersister)
+        Dim lstMessages As New List(Of String)
+        objConfig.TypeOfSchemaVersion = MEnums.ESchemaVersion.Version2_20150406
+        objConfig.AmountMaximumDonation = 250
+        ' The map is looked for beside the program, which is the current folder here.
+        IO.File.WriteAllText("BFPO_Map.csv", "57,BF1 4AA")
+        Dim strFile As String = WriteExtract("gifts",
+            "1,Mr,John,Smith,12,High St,ab12cd,," & DaysAgo(10) & ",100.00,",
+            "2,Ms,Jane,Doe,Rose Cottage,,,Y," & DaysAgo(10) & ",25.50,Y",
+            "3,Mr,Tom,Atkins,1,Camp,BFPO 57,," & DaysAgo(10) & ",10,",
+            "4,Mr,No,Postcode,1,Road,,," & DaysAgo(10) & ",10,",
+            "5,Mr,Late,Gift,1,Road,AB1 2CD,," & DaysAgo(-1) & ",10,",
+            "6,Mr,Old,Gift,1,Road,AB1 2CD,," & Date.Today.AddYears(-6).ToString("yyyy-MM-dd") & ",10,",
+            "7,Mr,Big,Gift,1,Road,AB1 2CD,," & DaysAgo(10) & ",300,")
+
+        Dim objReader As New GPReaderDonation(objConfig, objReclaim, objPersister)
+        AddHandler objReader.ErrorMessage, Sub(strMessage) lstMessages.Add(strMessage)
+        objReader.CreateReclaimFrom(strFile)
+
+        Dim lstGifts As List(Of CGift) = objReclaim.ListOfReclaimPeriod(0).ListOfGifts
+        Assert.Equal({"AB1 2CD", Nothing, "BF1 4AA"}, lstGifts.Select(Function(objGift) objGift.ObjectDonor.Data.AddressPostcode))
+        Assert.True(lstGifts(1).ObjectDonor.Data.IsOverseas)
+        Assert.True(lstGifts(1).ObjectDonorReference.Data.IsSponsoredAppeal)
+        Assert.Equal(25.5D, lstGifts(1).Data.AmountGift)
+        Assert.Contains("British Forces postcode map loaded (1 entries)", lstMessages)
+        Dim astrFailed() As String = FailedLines(objConfig, "gifts")
+        Assert.Equal(4, objReader.intFailedLineCount)
+        Assert.EndsWith(",postcode is required for UK address", astrFailed(0))
+        Assert.Contains(",date is after the reclaim date", astrFailed(1))
+        Assert.EndsWith(",date more than 5 years ago", astrFailed(2))
+        Assert.Contains(",amount greater than configured limit", astrFailed(3))
     End Sub
 
 End Class
