@@ -9,12 +9,7 @@ Public Class GatewayTests
         Dim objGateway As New CGatewayStub(intPollsNeeded, 0)
         Dim objCommunicate As New CGatewayCommunicate(intMaxPoll, MEnums.EGatewayEndpointType.LocalTestService, Nothing, CGatewayStub.URL)
         AddHandler objCommunicate.GatewayMessageStateChange, Sub(enmState, objSender) lstStates.Add(enmState)
-        objGateway.Start()
-        Try
-            objCommunicate.Submit(strMessage, enmType)
-        Finally
-            objGateway.Stop()
-        End Try
+        WithGateway(objGateway, Sub() objCommunicate.Submit(strMessage, enmType))
         Return (lstStates, objCommunicate)
     End Function
 

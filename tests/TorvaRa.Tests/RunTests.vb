@@ -45,18 +45,16 @@ Public Class RunTests
         Environment.CurrentDirectory = strFolder
         WriteExtracts()
         Directory.CreateDirectory("Debug")
-        objGateway.Start()
-        Try
-            Dim strOutput As String = RunProgram(strFolder, "-c", WriteSettings(strFolder, strCompress:="Y", strDebugFolder:="Debug"), "-d", "donations.csv")
+        WithGateway(objGateway,
+            Sub()
+                Dim strOutput As String = RunProgram(strFolder, "-c", WriteSettings(strFolder, strCompress:="Y", strDebugFolder:="Debug"), "-d", "donations.csv")
 
-            Assert.Contains("Message Acknowledged by Gateway", strOutput)
-            Assert.Contains("Gateway resources released. Transaction complete.", strOutput)
-            Assert.Contains("charity AB12345 with 3 gifts totalling 135.50 GBP", File.ReadAllText(Saved(strFolder, "Receipt.xml")))
-            Assert.Equal({"Submission_Sent", "Submission_Received", "Poll_Sent", "Poll_Received", "Poll_Sent", "Poll_Received", "Delete_Sent", "Delete_Received"},
-                         Directory.GetFiles("Debug").OrderBy(Function(strFile) strFile).Select(Function(strFile) Path.GetFileNameWithoutExtension(strFile).Substring(20)))
-        Finally
-            objGateway.Stop()
-        End Try
+                Assert.Contains("Message Acknowledged by Gateway", strOutput)
+                Assert.Contains("Gateway resources released. Transaction complete.", strOutput)
+                Assert.Contains("charity AB12345 with 3 gifts totalling 135.50 GBP", File.ReadAllText(Saved(strFolder, "Receipt.xml")))
+                Assert.Equal({"Submission_Sent", "Submission_Received", "Poll_Sent", "Poll_Received", "Poll_Sent", "Poll_Received", "Delete_Sent", "Delete_Received"},
+                             Directory.GetFiles("Debug").OrderBy(Function(strFile) strFile).Select(Function(strFile) Path.GetFileNameWithoutExtension(strFile).Substring(20)))
+            End Sub)
     End Sub
 
     <Fact>
@@ -65,20 +63,18 @@ Public Class RunTests
         Dim objGateway As New CGatewayStub(2, 1)
         Environment.CurrentDirectory = strFolder
         WriteExtracts()
-        objGateway.Start()
-        Try
-            Dim strSettings As String = WriteSettings(strFolder, intMaxPoll:=2)
-            Assert.Contains("Try polling again later using CorrelationID=", RunProgram(strFolder, "-c", strSettings, "-d", "donations.csv"))
-            Dim strCorrelationID As String = File.ReadAllText(Saved(strFolder, "CorrelationID.txt")).Trim
-            Assert.True(MUtils.IsValidCorrelationID(strCorrelationID))
-            Assert.False(File.Exists(Saved(strFolder, "Receipt.xml")))
+        WithGateway(objGateway,
+            Sub()
+                Dim strSettings As String = WriteSettings(strFolder, intMaxPoll:=2)
+                Assert.Contains("Try polling again later using CorrelationID=", RunProgram(strFolder, "-c", strSettings, "-d", "donations.csv"))
+                Dim strCorrelationID As String = File.ReadAllText(Saved(strFolder, "CorrelationID.txt")).Trim
+                Assert.True(MUtils.IsValidCorrelationID(strCorrelationID))
+                Assert.False(File.Exists(Saved(strFolder, "Receipt.xml")))
 
-            Assert.Contains("Gateway resources released", RunProgram(strFolder, "-c", strSettings, "-i", strCorrelationID))
-            Assert.Contains("with 3 gifts totalling 135.50 GBP", File.ReadAllText(Saved(strFolder, "Receipt.xml")))
-            Assert.Contains("Error 2000 (fatal): The CorrelationID [" & strCorrelationID & "] is not known", RunProgram(strFolder, "-c", strSettings, "-i", strCorrelationID))
-        Finally
-            objGateway.Stop()
-        End Try
+                Assert.Contains("Gateway resources released", RunProgram(strFolder, "-c", strSettings, "-i", strCorrelationID))
+                Assert.Contains("with 3 gifts totalling 135.50 GBP", File.ReadAllText(Saved(strFolder, "Receipt.xml")))
+                Assert.Contains("Error 2000 (fatal): The CorrelationID [" & strCorrelationID & "] is not known", RunProgram(strFolder, "-c", strSettings, "-i", strCorrelationID))
+            End Sub)
     End Sub
 
     <Fact>

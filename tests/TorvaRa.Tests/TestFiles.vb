@@ -148,4 +148,17 @@ Friend Module TestFiles
         Return File.ReadAllText(Saved(strFolder, "Submission.xml"))
     End Function
 
+
+    ''' <summary>
+    ''' Runs actRun while the gateway stand-in answers on the Local endpoint.
+    ''' </summary>
+    Friend Sub WithGateway(objGateway As CGatewayStub, actRun As Action)
+        objGateway.Start()
+        Try
+            actRun()
+        Finally
+            objGateway.Stop()
+        End Try
+    End Sub
+
 End Module

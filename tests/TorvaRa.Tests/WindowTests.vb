@@ -127,13 +127,11 @@ Public Class WindowTests
             Assert.Contains("1 row in the donations file was rejected", objMain.RichTextResults.Text)
             Assert.Equal("Send to Local server", objMain.ButtonSubmit.Text)
 
-            objGateway.Start()
-            Try
-                objMain.ButtonSubmit.PerformClick()
-                WaitFor(Function() objMain.ToolStripStatusLabel.Text = "Submission process complete")
-            Finally
-                objGateway.Stop()
-            End Try
+            WithGateway(objGateway,
+                Sub()
+                    objMain.ButtonSubmit.PerformClick()
+                    WaitFor(Function() objMain.ToolStripStatusLabel.Text = "Submission process complete")
+                End Sub)
             Assert.Contains("Message Acknowledged by Gateway", objMain.RichTextResults.Text)
             Assert.Contains("with 3 gifts totalling 135.50 GBP", objMain.RichTextResults.Text)
             Assert.True(File.Exists(Saved(strFolder, "Receipt.xml")))
@@ -163,13 +161,11 @@ Public Class WindowTests
 
             objMain.TextFileMainDonations.Text = Path.GetFullPath("good_CorrelationID.txt")
             Assert.Contains("Ready to send Correlation ID [" & strCorrelationID & "]", objMain.RichTextResults.Text)
-            objGateway.Start()
-            Try
-                objMain.ButtonSubmit.PerformClick()
-                WaitFor(Function() objMain.RichTextResults.Text.Contains("Transaction complete"))
-            Finally
-                objGateway.Stop()
-            End Try
+            WithGateway(objGateway,
+                Sub()
+                    objMain.ButtonSubmit.PerformClick()
+                    WaitFor(Function() objMain.RichTextResults.Text.Contains("Transaction complete"))
+                End Sub)
             Assert.Contains("with 3 gifts totalling 135.50 GBP", File.ReadAllText(Saved(strFolder, "Receipt.xml")))
         End Using
     End Sub
