@@ -487,8 +487,8 @@ Partial Public Class FGPConfig
             For intCount = 0 To mobjFormatConnectedCharities.Count - 1 Step 1
                 objColumn = mobjFormatConnectedCharities.ObjectColumnFormat(intCount)
                 ' Saved types are matched to file columns by position. Columns beyond the saved
-                ' list get Ignore.
-                If intCount < mobjConfig.ListOfHeaderConnectedCharities.Count Then
+                ' list, or every column when no list is saved, get Ignore.
+                If Not mobjConfig.ListOfHeaderConnectedCharities Is Nothing AndAlso intCount < mobjConfig.ListOfHeaderConnectedCharities.Count Then
                     objColumn.TypeOfColumnHeader = mobjConfig.ListOfHeaderConnectedCharities(intCount)
                 Else
                     objColumn.TypeOfColumnHeader = GPConfig.EHeaderConnectedCharities.Ignore
@@ -520,8 +520,8 @@ Partial Public Class FGPConfig
             For intCount = 0 To mobjFormatMainDonation.Count - 1 Step 1
                 objColumn = mobjFormatMainDonation.ObjectColumnFormat(intCount)
                 ' Saved types are matched to file columns by position. Columns beyond the saved
-                ' list get Ignore.
-                If intCount < mobjConfig.ListOfHeaderDonations.Count Then
+                ' list, or every column when no list is saved, get Ignore.
+                If Not mobjConfig.ListOfHeaderDonations Is Nothing AndAlso intCount < mobjConfig.ListOfHeaderDonations.Count Then
                     objColumn.TypeOfColumnHeader = mobjConfig.ListOfHeaderDonations(intCount)
                 Else
                     objColumn.TypeOfColumnHeader = GPConfig.EHeaderDonations.Ignore
@@ -553,8 +553,8 @@ Partial Public Class FGPConfig
             For intCount = 0 To mobjFormatOtherIncome.Count - 1 Step 1
                 objColumn = mobjFormatOtherIncome.ObjectColumnFormat(intCount)
                 ' Saved types are matched to file columns by position. Columns beyond the saved
-                ' list get Ignore.
-                If intCount < mobjConfig.ListOfHeaderOtherIncome.Count Then
+                ' list, or every column when no list is saved, get Ignore.
+                If Not mobjConfig.ListOfHeaderOtherIncome Is Nothing AndAlso intCount < mobjConfig.ListOfHeaderOtherIncome.Count Then
                     objColumn.TypeOfColumnHeader = mobjConfig.ListOfHeaderOtherIncome(intCount)
                 Else
                     objColumn.TypeOfColumnHeader = GPConfig.EHeaderOtherIncome.Ignore
@@ -586,8 +586,8 @@ Partial Public Class FGPConfig
             For intCount = 0 To mobjFormatOverclaim.Count - 1 Step 1
                 objColumn = mobjFormatOverclaim.ObjectColumnFormat(intCount)
                 ' Saved types are matched to file columns by position. Columns beyond the saved
-                ' list get Ignore.
-                If intCount < mobjConfig.ListOfHeaderOverclaim.Count Then
+                ' list, or every column when no list is saved, get Ignore.
+                If Not mobjConfig.ListOfHeaderOverclaim Is Nothing AndAlso intCount < mobjConfig.ListOfHeaderOverclaim.Count Then
                     objColumn.TypeOfColumnHeader = mobjConfig.ListOfHeaderOverclaim(intCount)
                 Else
                     objColumn.TypeOfColumnHeader = GPConfig.EHeaderOverclaim.Ignore
@@ -619,8 +619,8 @@ Partial Public Class FGPConfig
             For intCount = 0 To mobjFormatSmallDonations.Count - 1 Step 1
                 objColumn = mobjFormatSmallDonations.ObjectColumnFormat(intCount)
                 ' Saved types are matched to file columns by position. Columns beyond the saved
-                ' list get Ignore.
-                If intCount < mobjConfig.ListOfHeaderSmallDonations.Count Then
+                ' list, or every column when no list is saved, get Ignore.
+                If Not mobjConfig.ListOfHeaderSmallDonations Is Nothing AndAlso intCount < mobjConfig.ListOfHeaderSmallDonations.Count Then
                     objColumn.TypeOfColumnHeader = mobjConfig.ListOfHeaderSmallDonations(intCount)
                 Else
                     objColumn.TypeOfColumnHeader = GPConfig.EHeaderSmallDonations.Ignore
@@ -855,7 +855,8 @@ Partial Public Class FGPConfig
         If File.Exists(strFilename) = True Then
 
             ' The reader stays open in the field so later calls can read further lines from the
-            ' same file.
+            ' same file. A file loaded before is closed first.
+            If msrReaderConnectedCharities IsNot Nothing Then msrReaderConnectedCharities.Close()
             msrReaderConnectedCharities = New StreamReader(strFilename)
             ReadLineConnectedCharities()
             ButtonNextConnectedCharities.Text = mstrReadNextText

@@ -62,6 +62,8 @@ Partial Public Class FGPConfig
         ' A missing file does nothing: no reader is opened, no row is shown and the button caption
         ' is left unchanged. When the file exists, the first row is read straight away.
         If File.Exists(strFilename) Then
+            ' A file loaded before is closed first.
+            If msrReaderDonation IsNot Nothing Then msrReaderDonation.Close()
             msrReaderDonation = New StreamReader(strFilename)
             ReadLineDonation()
             ButtonNextDonation.Text = mstrReadNextText
@@ -70,6 +72,7 @@ Partial Public Class FGPConfig
 
     Private Sub LoadFileOtherIncome(ByVal strFilename As String)
         If File.Exists(strFilename) Then
+            If msrReaderOtherIncome IsNot Nothing Then msrReaderOtherIncome.Close()
             msrReaderOtherIncome = New StreamReader(strFilename)
             ReadLineOtherIncome()
             ButtonNextOtherIncome.Text = mstrReadNextText
@@ -78,6 +81,7 @@ Partial Public Class FGPConfig
 
     Private Sub LoadFileOverclaim(ByVal strFilename As String)
         If File.Exists(strFilename) Then
+            If msrReaderOverclaim IsNot Nothing Then msrReaderOverclaim.Close()
             msrReaderOverclaim = New StreamReader(strFilename)
             ReadLineOverclaim()
             ButtonNextOverclaimAdjust.Text = mstrReadNextText
@@ -86,6 +90,7 @@ Partial Public Class FGPConfig
 
     Private Sub LoadFileSmallDonations(ByVal strFilename As String)
         If File.Exists(strFilename) Then
+            If msrReaderSmallDonations IsNot Nothing Then msrReaderSmallDonations.Close()
             msrReaderSmallDonations = New StreamReader(strFilename)
             ReadLineSmallDonations()
             ButtonNextSmallDonations.Text = mstrReadNextText

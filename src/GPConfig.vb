@@ -141,26 +141,35 @@ Class GPConfig
 
     ''' <summary>
     ''' Backs Clone. The header lists are rebuilt element by element, so adding headers to the clone
-    ''' leaves the source lists unchanged. A source list that is Nothing, other than donations,
-    ''' stays Nothing here.
+    ''' leaves the source lists unchanged. A source list that is Nothing stays Nothing here.
     ''' </summary>
     Private Sub New(ByVal objConfig As GPConfig)
 
         With objConfig
+            mblnCheckForDuplicates = .mblnCheckForDuplicates
+            mblnFirstRowIsHeaderConnectedCharity = .mblnFirstRowIsHeaderConnectedCharity
+            mblnFirstRowIsHeaderDonation = .mblnFirstRowIsHeaderDonation
+            mblnFirstRowIsHeaderOtherIncome = .mblnFirstRowIsHeaderOtherIncome
+            mblnFirstRowIsHeaderOverclaim = .mblnFirstRowIsHeaderOverclaim
+            mblnFirstRowIsHeaderSmallDonations = .mblnFirstRowIsHeaderSmallDonations
             mblnGatewayCompress = .mblnGatewayCompress
+            mblnIsCreateOnly = .mblnIsCreateOnly
             mblnIsSilent = .mblnIsSilent
             mblnUseProxy = .mblnUseProxy
             mdblMaximumDonation = .mdblMaximumDonation
+            mdecGASDSLimit = .mdecGASDSLimit
             mdtmReclaimDate = .mdtmReclaimDate
             menmGatewayEndPointType = .menmGatewayEndPointType
             menmManagerType = .menmManagerType
             menmRegulator = .menmRegulator
             menmSchemaVersion = .menmSchemaVersion
             mintGatewayMaxPoll = .mintGatewayMaxPoll
-            mlstHeaderDonation = New Generic.List(Of EHeaderDonations)
-            For intIndex As Integer = 0 To .mlstHeaderDonation.Count - 1
-                mlstHeaderDonation.Add(.mlstHeaderDonation(intIndex))
-            Next
+            If Not .mlstHeaderDonation Is Nothing Then
+                mlstHeaderDonation = New Generic.List(Of EHeaderDonations)
+                For intIndex As Integer = 0 To .mlstHeaderDonation.Count - 1
+                    mlstHeaderDonation.Add(.mlstHeaderDonation(intIndex))
+                Next
+            End If
             If Not .mlstHeaderOtherIncome Is Nothing Then
                 mlstHeaderOtherIncome = New Generic.List(Of EHeaderOtherIncome)
                 For intIndex As Integer = 0 To .mlstHeaderOtherIncome.Count - 1
@@ -195,8 +204,11 @@ Class GPConfig
             mstrFilenameConfig = .mstrFilenameConfig
             mstrCorrelationID = .mstrCorrelationID
             mstrDebugFolder = .mstrDebugFolder
+            mstrFilenameConnectedCharities = .mstrFilenameConnectedCharities
             mstrFilenameDonations = .mstrFilenameDonations
+            mstrFilenameGASDSCommunityBuildings = .mstrFilenameGASDSCommunityBuildings
             mstrFilenameOtherIncome = .mstrFilenameOtherIncome
+            mstrFilenameOverclaimAdjustment = .mstrFilenameOverclaimAdjustment
             mstrGatewayOutputFolder = .mstrGatewayOutputFolder
             mstrGatewayPassword = .mstrGatewayPassword
             ' The URL is copied as stored rather than rebuilt, so the clone keeps the endpoint

@@ -52,6 +52,20 @@ Public Class ConfigTests
         Assert.True(objRead.IsFirstRowHeaderOverclaim)
         Assert.Equal(objConfig.ListOfHeaderOverclaim, objRead.ListOfHeaderOverclaim)
         Assert.Equal(objConfig.ListOfHeaderDonations, objRead.ListOfHeaderDonations)
+
+        ' A clone keeps every setting, and a config with no donation columns clones as well.
+        With objRead
+            .FilenameSmallDonations = "gasds.csv"
+            .FilenameConnectedCharities = "connected.csv"
+            .FilenameOverclaimAdjustment = "overclaim.csv"
+            .IsCreateOnly = True
+            .IsCheckForDuplicates = False
+        End With
+        Dim objClone As GPConfig = objRead.Clone()
+        Assert.Equal((True, 5000D, "gasds.csv", "connected.csv", "overclaim.csv", True, False),
+                     (objClone.IsFirstRowHeaderOverclaim, objClone.AmountGASDSLimit, objClone.FilenameSmallDonations, objClone.FilenameConnectedCharities,
+                      objClone.FilenameOverclaimAdjustment, objClone.IsCreateOnly, objClone.IsCheckForDuplicates))
+        Assert.Null(New GPConfig().Clone().ListOfHeaderDonations)
     End Sub
 
     Private Const mstrGoodCharity As String =

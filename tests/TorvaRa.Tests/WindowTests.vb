@@ -176,9 +176,12 @@ Public Class WindowTests
         Environment.CurrentDirectory = strFolder
         Dim strSettings As String = WriteSettings(strFolder)
         WriteExtracts()
+        ' No columns are saved yet for the connected charities extract.
+        File.WriteAllText(strSettings, Text.RegularExpressions.Regex.Replace(File.ReadAllText(strSettings), "<ConnectedCharityFormat>.*</ConnectedCharityFormat>", ""))
 
         Using objMain As FGPMain = OpenMain()
             objMain.TextFileMainDonations.Text = Path.GetFullPath("donations.csv")
+            objMain.TextFileConnectedCharities.Text = Path.GetFullPath("connected.csv")
 
             WithDialog(Of FGPConfig)(
                 Sub(objDialog)
@@ -215,6 +218,10 @@ Public Class WindowTests
                     objDialog.ButtonNextDonation.PerformClick()
                     Assert.Equal("Mr", objDialog.GridGift.Rows(0).Cells(2).Value)
                     objDialog.GridGift.Rows(9).Cells(1).Value = "Ignore"
+                    objDialog.TabControlConfig.SelectedTab = objDialog.TabPageConnectedCharities
+                    Assert.Equal({"Ignore", "Other Charity"}, {objDialog.GridConnectedCharities.Rows(0).Cells(1).Value, objDialog.GridConnectedCharities.Rows(0).Cells(2).Value})
+                    objDialog.GridConnectedCharities.Rows(0).Cells(1).Value = "CharityName"
+                    objDialog.GridConnectedCharities.Rows(1).Cells(1).Value = "CharityHMRCReference"
 
                     objDialog.TabControlConfig.SelectedTab = objDialog.TabPageOutputFolders
                     Dim strChosen As String = "unchanged"
@@ -231,6 +238,7 @@ Public Class WindowTests
             Assert.Contains("<Reference>CD54321</Reference>", strAfter)
             Assert.Contains("<PostCode>ef4 5gh</PostCode>", strAfter)
             Assert.Contains("<Col>Amount</Col>" & Environment.NewLine & "      <Col>Ignore</Col>", strAfter)
+            Assert.Contains("<Col>CharityName</Col>" & Environment.NewLine & "      <Col>CharityHMRCReference</Col>", strAfter)
             Assert.DoesNotContain("CONFIG:", objMain.RichTextResults.Text)
             Assert.Equal(Path.GetFullPath("donations.csv"), objMain.TextFileMainDonations.Text)
 
