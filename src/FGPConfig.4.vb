@@ -303,7 +303,7 @@ Partial Public Class FGPConfig
             TextAmountGASDSLimit.ForeColor = System.Drawing.Color.Black
             ' Math.Round rounds halves to even by default, so 12.125 becomes 12.12, not 12.13. The
             ' Double result is converted to Decimal only after rounding.
-            mobjConfig.AmountGASDSLimit = CDec(Math.Round(Val(TextAmountGASDSLimit.Text), 2))
+            mobjConfig.AmountGASDSLimit = CDec(Math.Round(CDbl(TextAmountGASDSLimit.Text), 2))
         Else
             ' Not in a valid format, show error
             TextAmountGASDSLimit.ForeColor = System.Drawing.Color.Red
@@ -318,7 +318,7 @@ Partial Public Class FGPConfig
         If IsNumeric(TextAmountMaximumDonation.Text) Then
             TextAmountMaximumDonation.ForeColor = System.Drawing.Color.Black
             ' The amount is rounded to two places, with halves to even, so 0.125 gives 0.12.
-            mobjConfig.AmountMaximumDonation = Math.Round(Val(TextAmountMaximumDonation.Text), 2)
+            mobjConfig.AmountMaximumDonation = Math.Round(CDbl(TextAmountMaximumDonation.Text), 2)
         Else
             ' Not in a valid format, show error
             TextAmountMaximumDonation.ForeColor = System.Drawing.Color.Red

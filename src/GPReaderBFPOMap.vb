@@ -138,9 +138,10 @@ Friend Class GPReaderBFPOMap
 
                         dblScratch = Val(strText)
 
-                        ' Rejects zero, negatives and fractions. "12.5" gives 12 against 12.5, and
-                        ' "-3" gives 3 against -3; both pairs are unequal.
-                        If dblScratch = 0 OrElse CInt(Math.Abs(dblScratch)) <> dblScratch Then
+                        ' Rejects zero, negatives, fractions and numbers too large for an Integer.
+                        ' "12.5" gives 12 against 12.5, and "-3" gives 3 against -3; both pairs are
+                        ' unequal.
+                        If dblScratch = 0 OrElse Math.Abs(dblScratch) > Integer.MaxValue OrElse CInt(Math.Abs(dblScratch)) <> dblScratch Then
 
                             RaiseEvent ErrorMessage("Invalid BFPO number", strLine)
                             blnIsError = True
@@ -174,6 +175,12 @@ Friend Class GPReaderBFPOMap
             End Select
 
         Next
+
+        ' A line with a number and no postcode has no mapping.
+        If astrValues.Length < 2 Then
+            RaiseEvent ErrorMessage("Invalid BFPO mapped postcode", strLine)
+            blnIsError = True
+        End If
 
         If Not blnIsError Then
 

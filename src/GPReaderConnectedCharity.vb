@@ -70,9 +70,9 @@ Friend Class GPReaderConnectedCharity
             strRecord = objReader.ReadLine
             If Not strRecord Is Nothing Then
                 If strRecord.Length > 0 Then
-                    ' Once the counter passes 1,000, further rows are written to the failed file
+                    ' Once the counter reaches 1,000, further rows are written to the failed file
                     ' without being parsed. They are still counted and reported in progress.
-                    If (intCount > 1000) Then
+                    If (intCount >= 1000) Then
                         WriteFailedLine(strRecord, "Number of connected charity entries exceeds 1,000")
                     Else
                         ParseValues(strRecord)
@@ -247,6 +247,7 @@ Friend Class GPReaderConnectedCharity
     End If
 
     ' Each failed row is the original line with its reason appended as a trailing field.
+    If strFailReason.Contains(",") Then strFailReason = """" & strFailReason & """"
     mswFailed.WriteLine("{0},{1}", strLine, strFailReason)
 
   End Sub

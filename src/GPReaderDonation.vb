@@ -242,6 +242,8 @@ Class GPReaderDonation
         End If
 
         ' The reason is added as one extra trailing field after the original line.
+        ' A reason holding a comma is quoted, so that it stays one column.
+        If strFailReason.Contains(",") Then strFailReason = """" & strFailReason & """"
         mswFailed.WriteLine("{0},{1}", strLine, strFailReason)
     End Sub
 
@@ -311,7 +313,7 @@ Class GPReaderDonation
                     blnRes = False
                     strFailReason_OUT = "amount is not a number"
                 Else
-                    dblAmount = Val(strValue)
+                    dblAmount = CDbl(strValue)
                     ' Valid range is £0.01 up to and including the configured maximum.
                     Select Case dblAmount
                         Case Is < 0.01
@@ -491,16 +493,17 @@ Class GPReaderDonation
     ''' </summary>
     Private Function IsValidBFPOMap(strValue As String, ByRef strPostcode_Out As String) As Boolean
         Dim blnRes As Boolean = False
-        Dim intNumber As Integer
+        Dim dblNumber As Double
         Dim objBFPOMap As GPReaderBFPOMap.CBFPOMap
 
         strValue = strValue.Replace(" ", String.Empty).ToUpper
 
         If mslstBFPOMap IsNot Nothing AndAlso strValue.StartsWith("BFPO") Then
             ' Spaces are removed first, so "bfpo 123" becomes "BFPO123" and looks up 123. Val
-            ' stops at the first non-digit, so "BFPO12A" looks up 12.
-            intNumber = Val(strValue.Substring(4))
-            If mslstBFPOMap.TryGetValue(intNumber, objBFPOMap) Then
+            ' stops at the first non-digit, so "BFPO12A" looks up 12. A number too large for an
+            ' Integer is in no map.
+            dblNumber = Val(strValue.Substring(4))
+            If Math.Abs(dblNumber) <= Integer.MaxValue AndAlso mslstBFPOMap.TryGetValue(CInt(dblNumber), objBFPOMap) Then
                 strPostcode_Out = objBFPOMap.TextPostCode
                 blnRes = True
             End If

@@ -76,7 +76,7 @@ Friend Class GPReaderOtherIncome
             strLine = objReader.ReadLine
             If Not strLine Is Nothing AndAlso strLine.Length > 0 Then
                 ' parse values
-                If intLineNum > 2000 Then
+                If intLineNum >= 2000 Then
                     ' Rows past the limit are not parsed, but they are still counted and reported
                     ' as rejected.
                     WriteFailedLine(strLine, "Number of other income entries exceeds 2,000")
@@ -229,7 +229,7 @@ Friend Class GPReaderOtherIncome
                 Else
                     ' Anything under one penny is rejected here, so the later zero check only
                     ' fires when the column was blank or absent.
-                    Dim dbl As Double = Val(strValue)
+                    Dim dbl As Double = CDbl(strValue)
                     If dbl < 0.01 Then
                         fReturn = False
                         strFailReason_OUT = "gross amount must be at least £0.01"
@@ -286,7 +286,7 @@ Friend Class GPReaderOtherIncome
                     fReturn = False
                     strFailReason_OUT = "tax is not a number"
                 Else
-                    Dim dbl As Double = Val(strValue)
+                    Dim dbl As Double = CDbl(strValue)
                     If dbl < 0.01 Then
                         fReturn = False
                         strFailReason_OUT = "tax must be at least £0.01"
@@ -315,6 +315,7 @@ Friend Class GPReaderOtherIncome
                 mswFailed.WriteLine(mstrHeaderRow)
             End If
         End If
+        If strFailReason.Contains(",") Then strFailReason = """" & strFailReason & """"
         mswFailed.WriteLine("{0},{1}", strLine, strFailReason)
     End Sub
 

@@ -189,7 +189,7 @@ Friend Class GPReaderOverclaimAdjust
                     fReturn = False
                     strFailReason_OUT = "donation amount overclaimed is not a number"
                 Else
-                    Dim dblValue As Double = Val(strValue)
+                    Dim dblValue As Double = CDbl(strValue)
                     ' Zero passes here; only negative values are rejected.
                     If dblValue < 0 Then
                         fReturn = False
@@ -204,7 +204,7 @@ Friend Class GPReaderOverclaimAdjust
                     fReturn = False
                     strFailReason_OUT = "GASDS amount overclaimed is not a number"
                 Else
-                    Dim dblValue As Double = Val(strValue)
+                    Dim dblValue As Double = CDbl(strValue)
                     If dblValue < 0 Then
                         fReturn = False
                         strFailReason_OUT = "GASDS amount overclaimed is not positive"

@@ -85,7 +85,7 @@ Friend Class GPReaderSmallDonations
             strLine = objReader.ReadLine
             If Not strLine Is Nothing AndAlso strLine.Length > 0 Then
                 ' parse values
-                If intLineNum > 1000 Then
+                If intLineNum >= 1000 Then
                     ' Rows past the limit are not parsed, but they are still counted and reported
                     ' as rejected.
                     WriteFailedLine(strLine, "Number of community building entries exceeds 1,000")
@@ -285,7 +285,7 @@ Friend Class GPReaderSmallDonations
                     fReturn = False
                     strFailReason_OUT = "donation is not a number"
                 Else
-                    Dim dblValue As Double = Val(strValue)
+                    Dim dblValue As Double = CDbl(strValue)
                     ' Checked in order: below one penny first, then above the configured limit.
                     ' The limit itself is allowed.
                     Select Case dblValue
@@ -355,6 +355,7 @@ Friend Class GPReaderSmallDonations
                 mswFailed.WriteLine(mstrHeaderRow)
             End If
         End If
+        If strFailReason.Contains(",") Then strFailReason = """" & strFailReason & """"
         mswFailed.WriteLine("{0},{1}", strLine, strFailReason)
     End Sub
 
