@@ -123,11 +123,13 @@ Public Class FGPMain
         ' OK, it's done; check this was a good date
         If formPicker.DatePicked > gdtmMinDate Then
             txtDate.Text = formPicker.DatePicked.ToShortDateString()
+            dtmDate = formPicker.DatePicked
         End If
+        formPicker.Dispose()
 
-        ' The picked date is returned even when the box was not changed, and the caller stores it
+        ' A rejected date gives back the date the picker was opened with, and the caller stores it
         ' in DateReclaim.
-        Return formPicker.DatePicked
+        Return dtmDate
 
     End Function
 
@@ -142,7 +144,7 @@ Public Class FGPMain
 
         Dim strCorrelationID As String
 
-        strCorrelationID = New IO.StreamReader(strFilePath).ReadLine()
+        strCorrelationID = IO.File.ReadLines(strFilePath).FirstOrDefault()
 
         If strCorrelationID IsNot Nothing Then
             ' Check that this is a valid CorrelationID
@@ -462,10 +464,10 @@ Public Class FGPMain
                 ' Doing a submission with a CorrelationID
                 If FileExists(TextFileMainDonations) Then
                     blnOKToSubmit = ReadCorrelationID(TextFileMainDonations.Text)
-
-                    ' Enable the button to submit a CorrelationID
-                    ButtonSubmit.Enabled = blnOKToSubmit
                 End If
+
+                ' Enable the button to submit a CorrelationID
+                ButtonSubmit.Enabled = blnOKToSubmit
 
                 ' CorrelationID submissions are one-use only
                 ' You cannot repeat a CorrelationID by definition

@@ -664,7 +664,7 @@ Friend Class GPManager
 				strMessage = String.Format("Waiting {0} seconds before polling for receipt...", objGatewayCommunicate.NumberPollInterval)
 				' The attempt count is appended only after the first poll. For example, a
 				' NumberPollCount of 2 with a maximum of 10 shows "(attempt 3 of 10)".
-				If objGatewayCommunicate.NumberPollCount > 1 Then	strMessage = strMessage & string.Format( "(attempt {0} of {1})", objGatewayCommunicate.NumberPollCount + 1, objGatewayCommunicate.NumberMaxPollCount) 
+				If objGatewayCommunicate.NumberPollCount > 0 Then	strMessage = strMessage & string.Format( "(attempt {0} of {1})", objGatewayCommunicate.NumberPollCount + 1, objGatewayCommunicate.NumberMaxPollCount) 
 				Show_TimedMessage( strMessage)
 			Case  MEnums.EGatewayCurrentState.Response 
 				strMessage = objGatewayCommunicate.TextReceiptMessage

@@ -60,6 +60,7 @@ Module GPStartup
                         ' Options taking a value step i onto it here, so the value is consumed and
                         ' never read as an option itself.
                         i += 1
+                        If i >= limit Then Exit Select
                         ' GetFullPath resolves a relative path against the current working
                         ' directory, so the existence checks and messages below show the absolute
                         ' path.
@@ -68,15 +69,18 @@ Module GPStartup
 
                     Case "-i" 'Timed out submission. Get the record from that
                         i += 1
+                        If i >= limit Then Exit Select
                         mobjConfig.CorrelationID = lstrArgs.Item(i)
                         blnCorrelationWarningGiven = True
 
                     Case "-c" ' Config file defined by next argument
                         i += 1
+                        If i >= limit Then Exit Select
                         mobjConfig.FilenameConfig = IO.Path.GetFullPath(lstrArgs.Item(i))
 
                     Case "-r" ' Reclaim Date given - date set up in following argument
                         i += 1
+                        If i >= limit Then Exit Select
                         ' A bad date does not stop parsing; it only raises the error count, which
                         ' is checked after the loop.
                         GetAndCheckReclaimDate(lstrArgs.Item(i))
@@ -93,21 +97,25 @@ Module GPStartup
 
                     Case "-oi" 'Other Income file, defined by the next argument
                         i += 1
+                        If i >= limit Then Exit Select
                         mobjConfig.FilenameOtherIncome = IO.Path.GetFullPath(lstrArgs.Item(i))
                         blnOtherIncomeWarningGiven = True
 
                     Case "-sd"  'Small donations file defined by next argument
                         i += 1
+                        If i >= limit Then Exit Select
                         mobjConfig.FilenameSmallDonations = IO.Path.GetFullPath(lstrArgs.Item(i))
                         blnSmallDonationsWarningGiven = True
 
                     Case "-cc" 'Connected charities file defined by next argument
                         i += 1
+                        If i >= limit Then Exit Select
                         mobjConfig.FilenameConnectedCharities = IO.Path.GetFullPath(lstrArgs.Item(i))
                         blnConnectedCharitiesWarningGiven = True
 
                     Case "-adj" 'Overclaim adjustment file defined by the next argument
                         i += 1
+                        If i >= limit Then Exit Select
                         mobjConfig.FilenameOverclaimAdjustment = IO.Path.GetFullPath(lstrArgs.Item(i))
                         blnOverclaimAdjustmentWarningGiven = True
 
@@ -121,6 +129,9 @@ Module GPStartup
                 ' Moves past the option, or past its value when the case has already advanced i.
                 i += 1
             Loop While i < limit
+
+            ' An option that takes a value came last, without its value.
+            If i > limit Then mintErrCount += 1
 
             'Check that we have enough arguments
             blnDataGiven = blnDonationsGiven OrElse blnOtherIncomeWarningGiven _

@@ -313,7 +313,7 @@ Friend Module MEnums
         Schema_1001 = 1001
         AuthenticationDigital_1002 = 1002
         CorrelationIDFilled_1020 = 1020
-        CorrelationIDInvalid_1035 = 1021
+        CorrelationIDInvalid_1035 = 1035
         StartDateInvalid_1038 = 1038
         DateInvalid_1039 = 1039
         InconsistentMethod_1040 = 1040
@@ -323,7 +323,7 @@ Friend Module MEnums
         CorrelationIDNotFound_2000 = 2000
         TooLarge_2001 = 2001
         Incomplete_2002 = 2002
-        AcknowledgementTimeout_2005 = 2003
+        AcknowledgementTimeout_2005 = 2005
 
         ProcessFail_3000 = 3000
         SubmissionFail_3001 = 3001

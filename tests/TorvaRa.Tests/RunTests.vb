@@ -9,6 +9,7 @@ Public Class RunTests
         Dim strUsage As String = "The valid arguments are:-"
 
         Assert.Contains(strUsage, RunProgram(strFolder, "-d", "a.csv", "-h"))
+        Assert.Contains(strUsage, RunProgram(strFolder, "-d", "a.csv", "-c"))
         Assert.Contains("One of an extract file and the CorrelationID are required" & Environment.NewLine & Environment.NewLine & strUsage, RunProgram(strFolder, "-r", DaysAgo(1)))
         Assert.Contains("One of an extract file and the CorrelationID are required", RunProgram(strFolder, "-d", "a.csv", "-i", "0123456789ABCDEF0123456789ABCDEF"))
         Assert.Contains("The value given for the reclaim date [notadate] is not valid", RunProgram(strFolder, "-d", "a.csv", "-r", "notadate"))

@@ -158,6 +158,10 @@ Public Class WindowTests
                                 End Sub, Sub() objMain.TextFileMainDonations.Text = Path.GetFullPath("bad_CorrelationID.txt"))
             Assert.Equal("Invalid Correlation ID", strBoxTitle)
             Assert.False(objMain.ButtonSubmit.Enabled)
+            objMain.TextFileMainDonations.Text = Path.GetFullPath("good_CorrelationID.txt")
+            Assert.True(objMain.ButtonSubmit.Enabled)
+            objMain.TextFileMainDonations.Text = "missing.txt"
+            Assert.False(objMain.ButtonSubmit.Enabled)
 
             objMain.TextFileMainDonations.Text = Path.GetFullPath("good_CorrelationID.txt")
             Assert.Contains("Ready to send Correlation ID [" & strCorrelationID & "]", objMain.RichTextResults.Text)
