@@ -112,7 +112,7 @@ Friend Class GPReaderBFPOMap
         Dim astrValues As String()
         Dim intCol As Integer
         Dim strText As String
-        Dim dblScratch As Double
+        Dim dblNumber As Double
         Dim blnIsError As Boolean = False
 
         objNewItem = New CBFPOMap
@@ -136,19 +136,19 @@ Friend Class GPReaderBFPOMap
 
                     Else
 
-                        dblScratch = Val(strText)
+                        dblNumber = Val(strText)
 
                         ' Rejects zero, negatives, fractions and numbers too large for an Integer.
                         ' "12.5" gives 12 against 12.5, and "-3" gives 3 against -3; both pairs are
                         ' unequal.
-                        If dblScratch = 0 OrElse Math.Abs(dblScratch) > Integer.MaxValue OrElse CInt(Math.Abs(dblScratch)) <> dblScratch Then
+                        If dblNumber = 0 OrElse Math.Abs(dblNumber) > Integer.MaxValue OrElse CInt(Math.Abs(dblNumber)) <> dblNumber Then
 
                             RaiseEvent ErrorMessage("Invalid BFPO number", strLine)
                             blnIsError = True
 
                         Else
 
-                            objNewItem.NumberBFPO = CInt(dblScratch)
+                            objNewItem.NumberBFPO = CInt(dblNumber)
 
                         End If
 

@@ -116,8 +116,7 @@ Friend Class GPReaderConnectedCharity
         ' One flag per connected-charity field, indexed by its column enum value. A flag is set
         ' when that field's value was rejected, so the missing-value checks below don't add a
         ' second reason for the same field.
-        Dim aflgConnectedCharityFieldSet(3) As Boolean
-        Dim intIndexCharity As Integer
+        Dim blnErrors(3) As Boolean
 
         Dim intIndexConnectedCharityMax As Integer
 
@@ -142,21 +141,20 @@ Friend Class GPReaderConnectedCharity
                 End If
                 ' Marks this field as already reported, which suppresses the "no charity name" or
                 ' "no charity reference" reason for it.
-                intIndexCharity = maenmColumnHeader(intCount)
-                aflgConnectedCharityFieldSet(intIndexCharity) = True
+                blnErrors(maenmColumnHeader(intCount)) = True
                 lstFailReasons.Add(strFailReason_OUT)
             End If
         Next
         With objConnectedCharity.Data
             ' A blank or absent value is accepted by AddValue and leaves the property unset, so it
             ' is caught here. A blank column and a missing column give the same reason.
-            If Not aflgConnectedCharityFieldSet(GPConfig.EHeaderConnectedCharities.CharityName) Then
+            If Not blnErrors(GPConfig.EHeaderConnectedCharities.CharityName) Then
                 If .NameConnectedCharity Is Nothing OrElse .NameConnectedCharity.Length = 0 Then
                     If lstFailReasons Is Nothing Then lstFailReasons = New List(Of String)
                     lstFailReasons.Add("no charity name")
                 End If
             End If
-            If Not aflgConnectedCharityFieldSet(GPConfig.EHeaderConnectedCharities.CharityHMRCReference) Then
+            If Not blnErrors(GPConfig.EHeaderConnectedCharities.CharityHMRCReference) Then
                 If .RefConnectedCharity Is Nothing OrElse .RefConnectedCharity.Length = 0 Then
                     If lstFailReasons Is Nothing Then lstFailReasons = New List(Of String)
                     lstFailReasons.Add("no charity reference")

@@ -113,13 +113,13 @@ Friend Class GPReaderOtherIncome
 
         Dim intColIndex As Integer = 0
         Dim strFailReason As String = Nothing
-        Dim maddfailreasons As List(Of String) = Nothing
+        Dim lstFailReasons As List(Of String) = Nothing
 
         ' create object
         Dim objOtherIncome As New COtherIncome(mobjDataPersister)
         ' Indexed by EHeaderOtherIncome value, so every value of that enum must lie between 0 and
         ' 5.
-        Dim baddedcolumn(5) As Boolean ' is flag set if column has been used 
+        Dim blnErrors(5) As Boolean
 
         ' loop through columns
         Dim intLastColumn As Integer = maenmColumnHeader.Length - 1
@@ -129,20 +129,20 @@ Friend Class GPReaderOtherIncome
             ' Extra cells end the column loop and reject the row, though the cells already read
             ' have been stored.
             If intColIndex > intLastColumn Then
-                If maddfailreasons Is Nothing Then
-                    maddfailreasons = New List(Of String)
+                If lstFailReasons Is Nothing Then
+                    lstFailReasons = New List(Of String)
                 End If
-                maddfailreasons.Add("more columns than are defined in config file")
+                lstFailReasons.Add("more columns than are defined in config file")
                 Exit For
             End If
             If Not AddValue(strCell(intColIndex), intColIndex, objOtherIncome, strFailReason) Then
-                If maddfailreasons Is Nothing Then
-                    maddfailreasons = New List(Of String)
+                If lstFailReasons Is Nothing Then
+                    lstFailReasons = New List(Of String)
                 End If
                 ' Marks the column as already failed so the missing-value checks below don't add a
                 ' second reason for it.
-                baddedcolumn(CInt(maenmColumnHeader(intColIndex))) = True
-                maddfailreasons.Add(strFailReason)
+                blnErrors(maenmColumnHeader(intColIndex)) = True
+                lstFailReasons.Add(strFailReason)
             End If
         Next
 
@@ -150,48 +150,48 @@ Friend Class GPReaderOtherIncome
         Dim objData As COtherIncomeData = objOtherIncome.Data()
         ' AddValue accepts a blank cell without setting anything, so a missing or empty column is
         ' caught here because the default value is still in place.
-        If Not baddedcolumn(CInt(GPConfig.EHeaderOtherIncome.GrossAmount)) Then
+        If Not blnErrors(GPConfig.EHeaderOtherIncome.GrossAmount) Then
             If objData.AmountGross < 0.01 Then
-                If maddfailreasons Is Nothing Then
-                    maddfailreasons = New List(Of String)
+                If lstFailReasons Is Nothing Then
+                    lstFailReasons = New List(Of String)
                 End If
-                maddfailreasons.Add("no gross amount")
+                lstFailReasons.Add("no gross amount")
             End If
         End If
-        If Not baddedcolumn(CInt(GPConfig.EHeaderOtherIncome.TaxDeducted)) Then
+        If Not blnErrors(GPConfig.EHeaderOtherIncome.TaxDeducted) Then
             If objData.AmountTaxDeducted < 0.01 Then
-                If maddfailreasons Is Nothing Then
-                    maddfailreasons = New List(Of String)
+                If lstFailReasons Is Nothing Then
+                    lstFailReasons = New List(Of String)
                 End If
-                maddfailreasons.Add("no tax deducted amount")
+                lstFailReasons.Add("no tax deducted amount")
             End If
         End If
-        If Not baddedcolumn(CInt(GPConfig.EHeaderOtherIncome.IncomeDate)) Then
+        If Not blnErrors(GPConfig.EHeaderOtherIncome.IncomeDate) Then
             If objData.DateIncome <= MUtils.gdtmMinDate Then
-                If maddfailreasons Is Nothing Then
-                    maddfailreasons = New List(Of String)
+                If lstFailReasons Is Nothing Then
+                    lstFailReasons = New List(Of String)
                 End If
-                maddfailreasons.Add("no income date")
+                lstFailReasons.Add("no income date")
             End If
         End If
 
         ' if no name - then fail
-        If Not baddedcolumn(CInt(GPConfig.EHeaderOtherIncome.Payer)) Then
+        If Not blnErrors(GPConfig.EHeaderOtherIncome.Payer) Then
             If objData.NamePayer Is Nothing OrElse objData.NamePayer.Length = 0 Then
-                If maddfailreasons Is Nothing Then
-                    maddfailreasons = New List(Of String)
+                If lstFailReasons Is Nothing Then
+                    lstFailReasons = New List(Of String)
                 End If
-                maddfailreasons.Add("no payer")
+                lstFailReasons.Add("no payer")
             End If
         End If
         objData = Nothing
 
         ' add to objects
-        If maddfailreasons Is Nothing Then
+        If lstFailReasons Is Nothing Then
             mobjReclaimPeriod.AddOtherIncome(objOtherIncome)
         Else
             ' Reasons are joined into one text, for example "no payer and invalid date".
-            WriteFailedLine(strLine, Join(maddfailreasons.ToArray(), " and "))
+            WriteFailedLine(strLine, Join(lstFailReasons.ToArray(), " and "))
         End If
 
     End Sub
@@ -204,7 +204,7 @@ Friend Class GPReaderOtherIncome
     ''' </summary>
     Private Function AddValue(ByVal strValue As String, ByVal intColIndex As Integer, ByVal objOtherIncome As COtherIncome, ByRef strFailReason_OUT As String) As Boolean
 
-        Dim fReturn As Boolean = True
+        Dim blnRes As Boolean = True
         strFailReason_OUT = Nothing
 
         ' trim - should have been done on file read but should do again - also check if empty value
@@ -224,39 +224,39 @@ Friend Class GPReaderOtherIncome
 
             Case GPConfig.EHeaderOtherIncome.GrossAmount
                 If Not IsNumeric(strValue) Then
-                    fReturn = False
+                    blnRes = False
                     strFailReason_OUT = "gross amount is not a number"
                 Else
                     ' Anything under one penny is rejected here, so the later zero check only
                     ' fires when the column was blank or absent.
-                    Dim dbl As Double = CDbl(strValue)
-                    If dbl < 0.01 Then
-                        fReturn = False
+                    Dim dblValue As Double = CDbl(strValue)
+                    If dblValue < 0.01 Then
+                        blnRes = False
                         strFailReason_OUT = "gross amount must be at least £0.01"
                     Else
-                        objOtherIncome.Data().AmountGross = CDec(dbl)
+                        objOtherIncome.Data().AmountGross = CDec(dblValue)
                     End If
                 End If
 
             Case GPConfig.EHeaderOtherIncome.IncomeDate
                 If Not IsDate(strValue) Then
-                    fReturn = False
+                    blnRes = False
                     strFailReason_OUT = "invalid date"
                 Else
-                    Dim dtm As Date = CDate(strValue)
+                    Dim dtmDate As Date = CDate(strValue)
 
                     ' Both bounds are inclusive, so the reclaim date itself and the earliest date
                     ' are accepted.
-                    Select Case dtm
+                    Select Case dtmDate
                         Case Is > mdtmReclaimDate
-                            fReturn = False
+                            blnRes = False
                             strFailReason_OUT = String.Format("date is after the reclaim date [{0:d}]", mdtmReclaimDate)
                         Case Is < mdtmEarliestDate
-                            fReturn = False
+                            blnRes = False
                             strFailReason_OUT = "date more than 5 years ago"
                         Case Else
 
-                            objOtherIncome.Data().DateIncome = dtm
+                            objOtherIncome.Data().DateIncome = dtmDate
                     End Select
 
                 End If
@@ -268,7 +268,7 @@ Friend Class GPReaderOtherIncome
                 If Not MUtils.StartsAlphaNumeric(strValue, 40) Then
                     strValue = MUtils.EnsureAlphaNumericStart(strValue)
                     If Not MUtils.StartsAlphaNumeric(strValue, 40) Then
-                        fReturn = False
+                        blnRes = False
                         ' The length in the message is that of the value after cleaning.
                         If strValue.Length > 40 Then
                             strFailReason_OUT = String.Format("payer longer than max (40), is {0}", strValue.Length)
@@ -277,21 +277,21 @@ Friend Class GPReaderOtherIncome
                         End If
                     End If
                 End If
-                If fReturn Then
+                If blnRes Then
                     objOtherIncome.Data().NamePayer = strValue
                 End If
 
             Case GPConfig.EHeaderOtherIncome.TaxDeducted
                 If Not IsNumeric(strValue) Then
-                    fReturn = False
+                    blnRes = False
                     strFailReason_OUT = "tax is not a number"
                 Else
-                    Dim dbl As Double = CDbl(strValue)
-                    If dbl < 0.01 Then
-                        fReturn = False
+                    Dim dblValue As Double = CDbl(strValue)
+                    If dblValue < 0.01 Then
+                        blnRes = False
                         strFailReason_OUT = "tax must be at least £0.01"
                     Else
-                        objOtherIncome.Data().AmountTaxDeducted = CDec(dbl)
+                        objOtherIncome.Data().AmountTaxDeducted = CDec(dblValue)
                     End If
                 End If
 
@@ -299,7 +299,7 @@ Friend Class GPReaderOtherIncome
 
         End Select
 
-        Return fReturn
+        Return blnRes
 
     End Function
 

@@ -90,7 +90,7 @@ Friend Class GPReaderOverclaimAdjust
 
         Dim intColIndex As Integer = 0
         Dim strFailReason As String = Nothing
-        Dim maddfailreasons As List(Of String) = Nothing
+        Dim lstFailReasons As List(Of String) = Nothing
 
         ' create object
         Dim objOverclaim As New COverClaim
@@ -98,13 +98,13 @@ Friend Class GPReaderOverclaimAdjust
         ' A Static local keeps its value across calls on this reader. It is set only when a row is
         ' accepted, so rejected rows before it don't use up the single line, and every row after
         ' the accepted one is rejected.
-        Static sflagadded As Boolean = False
-        If sflagadded Then
-            If maddfailreasons Is Nothing Then
-                maddfailreasons = New List(Of String)
+        Static sblnLineAdded As Boolean = False
+        If sblnLineAdded Then
+            If lstFailReasons Is Nothing Then
+                lstFailReasons = New List(Of String)
             End If
-            maddfailreasons.Add("only one line expected")
-            WriteFailedLine(strLine, Join(maddfailreasons.ToArray(), " and "))
+            lstFailReasons.Add("only one line expected")
+            WriteFailedLine(strLine, Join(lstFailReasons.ToArray(), " and "))
             Exit Sub
         End If
 
@@ -113,17 +113,17 @@ Friend Class GPReaderOverclaimAdjust
         strCell = MUtils.SplitCSVLine(strLine)
         For intColIndex = 0 To strCell.Length - 1
             If intColIndex > intLastColumn Then
-                If maddfailreasons Is Nothing Then
-                    maddfailreasons = New List(Of String)
+                If lstFailReasons Is Nothing Then
+                    lstFailReasons = New List(Of String)
                 End If
-                maddfailreasons.Add("more columns than are defined in config file")
+                lstFailReasons.Add("more columns than are defined in config file")
                 Exit For
             End If
             If Not AddValue(strCell(intColIndex), intColIndex, objOverclaim, strFailReason) Then
-                If maddfailreasons Is Nothing Then
-                    maddfailreasons = New List(Of String)
+                If lstFailReasons Is Nothing Then
+                    lstFailReasons = New List(Of String)
                 End If
-                maddfailreasons.Add(strFailReason)
+                lstFailReasons.Add(strFailReason)
             End If
         Next
 
@@ -131,24 +131,24 @@ Friend Class GPReaderOverclaimAdjust
         With objOverclaim
             ' Zero in one column is allowed, but the two amounts together must be above zero.
             If .AmountOverclaimGASDS + .AmountOverclaimMain = 0D Then
-                If maddfailreasons Is Nothing Then
-                    maddfailreasons = New List(Of String)
+                If lstFailReasons Is Nothing Then
+                    lstFailReasons = New List(Of String)
                 End If
-                maddfailreasons.Add("no overclaim amount")
+                lstFailReasons.Add("no overclaim amount")
             Else
                 ' An explanation is only demanded when there is an amount, so a row with neither
                 ' gets just "no overclaim amount".
                 If .TextReason Is Nothing OrElse .TextReason.Length = 0 Then
-                    If maddfailreasons Is Nothing Then
-                        maddfailreasons = New List(Of String)
+                    If lstFailReasons Is Nothing Then
+                        lstFailReasons = New List(Of String)
                     End If
-                    maddfailreasons.Add("no information given about the overclaim")
+                    lstFailReasons.Add("no information given about the overclaim")
                 End If
             End If
         End With
 
         ' add to objects
-        If maddfailreasons Is Nothing Then
+        If lstFailReasons Is Nothing Then
             ' Overwrites any amounts already on the reclaim and replaces its note.
             mobjReclaim.Data().AmountOverclaimAdjustmentMain = objOverclaim.AmountOverclaimMain
             mobjReclaim.Data().AmountOverclaimAdjustmentGASDS = objOverclaim.AmountOverclaimGASDS
@@ -156,9 +156,9 @@ Friend Class GPReaderOverclaimAdjust
             objNote.Data().TextNote = objOverclaim.TextReason
             mobjReclaim.ObjectNote = objNote
 
-            sflagadded = True
+            sblnLineAdded = True
         Else
-            WriteFailedLine(strLine, Join(maddfailreasons.ToArray(), " and "))
+            WriteFailedLine(strLine, Join(lstFailReasons.ToArray(), " and "))
         End If
 
     End Sub
@@ -166,7 +166,7 @@ Friend Class GPReaderOverclaimAdjust
 
     Private Function AddValue(ByVal strValue As String, ByVal intColIndex As Integer, ByVal objOverclaim As COverClaim, ByRef strFailReason_OUT As String) As Boolean
 
-        Dim fReturn As Boolean = True
+        Dim blnRes As Boolean = True
         strFailReason_OUT = Nothing
 
         ' trim - should have been done on file read but should do again - also check if empty value
@@ -186,13 +186,13 @@ Friend Class GPReaderOverclaimAdjust
 
             Case GPConfig.EHeaderOverclaim.MainDonationOverclaim
                 If Not IsNumeric(strValue) Then
-                    fReturn = False
+                    blnRes = False
                     strFailReason_OUT = "donation amount overclaimed is not a number"
                 Else
                     Dim dblValue As Double = CDbl(strValue)
                     ' Zero passes here; only negative values are rejected.
                     If dblValue < 0 Then
-                        fReturn = False
+                        blnRes = False
                         strFailReason_OUT = "donation amount overclaimed is not positive"
                     Else
                         objOverclaim.AmountOverclaimMain = CDec(dblValue)
@@ -201,12 +201,12 @@ Friend Class GPReaderOverclaimAdjust
 
             Case GPConfig.EHeaderOverclaim.GASDSOverclaim
                 If Not IsNumeric(strValue) Then
-                    fReturn = False
+                    blnRes = False
                     strFailReason_OUT = "GASDS amount overclaimed is not a number"
                 Else
                     Dim dblValue As Double = CDbl(strValue)
                     If dblValue < 0 Then
-                        fReturn = False
+                        blnRes = False
                         strFailReason_OUT = "GASDS amount overclaimed is not positive"
                     Else
                         objOverclaim.AmountOverclaimGASDS = CDec(dblValue)
@@ -221,7 +221,7 @@ Friend Class GPReaderOverclaimAdjust
 
         End Select
 
-        Return fReturn
+        Return blnRes
 
     End Function
 

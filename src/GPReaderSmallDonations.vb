@@ -118,13 +118,13 @@ Friend Class GPReaderSmallDonations
 
         Dim intColIndex As Integer = 0
         Dim strFailReason As String = Nothing
-        Dim maddfailreasons As List(Of String) = Nothing
+        Dim lstFailReasons As List(Of String) = Nothing
 
         ' create object
         Dim objSmallDonations As New CSmallDonations(mobjDataPersister)
         ' Indexed by EHeaderSmallDonations value, so every value of that enum must lie between 0
         ' and 6.
-        Dim baddedcolumn(6) As Boolean ' is flag set if column has been used 
+        Dim blnErrors(6) As Boolean
 
         ' loop through columns
         Dim intLastColumn As Integer = maenmColumnHeader.Length - 1
@@ -132,20 +132,20 @@ Friend Class GPReaderSmallDonations
         strCell = MUtils.SplitCSVLine(strLine)
         For intColIndex = 0 To strCell.Length - 1
             If intColIndex > intLastColumn Then
-                If maddfailreasons Is Nothing Then
-                    maddfailreasons = New List(Of String)
+                If lstFailReasons Is Nothing Then
+                    lstFailReasons = New List(Of String)
                 End If
-                maddfailreasons.Add("more columns than are defined in config file")
+                lstFailReasons.Add("more columns than are defined in config file")
                 Exit For
             End If
             If Not AddValue(strCell(intColIndex), intColIndex, objSmallDonations, strFailReason) Then
-                If maddfailreasons Is Nothing Then
-                    maddfailreasons = New List(Of String)
+                If lstFailReasons Is Nothing Then
+                    lstFailReasons = New List(Of String)
                 End If
                 ' Marks the column as already failed so the checks below don't report it a second
                 ' time.
-                baddedcolumn(CInt(maenmColumnHeader(intColIndex))) = True
-                maddfailreasons.Add(strFailReason)
+                blnErrors(maenmColumnHeader(intColIndex)) = True
+                lstFailReasons.Add(strFailReason)
             End If
         Next
 
@@ -153,12 +153,12 @@ Friend Class GPReaderSmallDonations
         Dim objData As CSmallDonationsData = objSmallDonations.Data()
         ' A blank or absent total leaves the amount at zero, because AddValue accepts blank cells
         ' without setting anything.
-        If Not baddedcolumn(CInt(GPConfig.EHeaderSmallDonations.DonationsTotal)) Then
+        If Not blnErrors(GPConfig.EHeaderSmallDonations.DonationsTotal) Then
             If objData.AmountDonation = 0D Then
-                If maddfailreasons Is Nothing Then
-                    maddfailreasons = New List(Of String)
+                If lstFailReasons Is Nothing Then
+                    lstFailReasons = New List(Of String)
                 End If
-                maddfailreasons.Add("no donation amount")
+                lstFailReasons.Add("no donation amount")
             End If
         End If
         ' check donations end date (default to reclaim date if not given)
@@ -176,41 +176,41 @@ Friend Class GPReaderSmallDonations
             objSmallDonations.Data().TypeOfDonationSource = MEnums.ESmallDonationSource.MainCharity
         Else
             objSmallDonations.Data().TypeOfDonationSource = MEnums.ESmallDonationSource.CommunityBuilding
-            Dim objData2 As CCommunityBuildingData = objSmallDonations.ObjectCommunityBuilding.Data()
+            Dim objBuildingData As CCommunityBuildingData = objSmallDonations.ObjectCommunityBuilding.Data()
             ' Once any building field is given, the name, first line and postcode are all
             ' required. A column that already failed is not reported twice.
-            If Not baddedcolumn(CInt(GPConfig.EHeaderSmallDonations.BuildingName)) Then
-                If objData2.AddressBuildingName Is Nothing OrElse objData2.AddressBuildingName.Length = 0 Then
-                    If maddfailreasons Is Nothing Then
-                        maddfailreasons = New List(Of String)
+            If Not blnErrors(GPConfig.EHeaderSmallDonations.BuildingName) Then
+                If objBuildingData.AddressBuildingName Is Nothing OrElse objBuildingData.AddressBuildingName.Length = 0 Then
+                    If lstFailReasons Is Nothing Then
+                        lstFailReasons = New List(Of String)
                     End If
-                    maddfailreasons.Add("building name required")
+                    lstFailReasons.Add("building name required")
                 End If
             End If
-            If Not baddedcolumn(CInt(GPConfig.EHeaderSmallDonations.AddressFirstLine)) Then
-                If objData2.AddressFirstLine Is Nothing OrElse objData2.AddressFirstLine.Length = 0 Then
-                    If maddfailreasons Is Nothing Then
-                        maddfailreasons = New List(Of String)
+            If Not blnErrors(GPConfig.EHeaderSmallDonations.AddressFirstLine) Then
+                If objBuildingData.AddressFirstLine Is Nothing OrElse objBuildingData.AddressFirstLine.Length = 0 Then
+                    If lstFailReasons Is Nothing Then
+                        lstFailReasons = New List(Of String)
                     End If
-                    maddfailreasons.Add("first line of address required")
+                    lstFailReasons.Add("first line of address required")
                 End If
             End If
-            If Not baddedcolumn(CInt(GPConfig.EHeaderSmallDonations.Postcode)) Then
-                If objData2.AddressPostCode Is Nothing OrElse objData2.AddressPostCode.Length = 0 Then
-                    If maddfailreasons Is Nothing Then
-                        maddfailreasons = New List(Of String)
+            If Not blnErrors(GPConfig.EHeaderSmallDonations.Postcode) Then
+                If objBuildingData.AddressPostCode Is Nothing OrElse objBuildingData.AddressPostCode.Length = 0 Then
+                    If lstFailReasons Is Nothing Then
+                        lstFailReasons = New List(Of String)
                     End If
-                    maddfailreasons.Add("postcode required")
+                    lstFailReasons.Add("postcode required")
                 End If
             End If
-            objData2 = Nothing
+            objBuildingData = Nothing
         End If
 
         ' add to objects
-        If maddfailreasons Is Nothing Then
+        If lstFailReasons Is Nothing Then
             mobjReclaimPeriod.AddSmallDonations(objSmallDonations)
         Else
-            WriteFailedLine(strLine, Join(maddfailreasons.ToArray(), " and "))
+            WriteFailedLine(strLine, Join(lstFailReasons.ToArray(), " and "))
         End If
 
     End Sub
@@ -222,7 +222,7 @@ Friend Class GPReaderSmallDonations
     ''' </summary>
     Private Function AddValue(ByVal strValue As String, ByVal intColIndex As Integer, ByVal objSmallDonations As CSmallDonations, ByRef strFailReason_OUT As String) As Boolean
 
-        Dim fReturn As Boolean = True
+        Dim blnRes As Boolean = True
         strFailReason_OUT = Nothing
 
         ' trim - should have been done on file read but should do again - also check if empty value
@@ -244,7 +244,7 @@ Friend Class GPReaderSmallDonations
                 If Not MUtils.StartsAlphaNumeric(strValue, 40) Then ' cib (community interest build 40)
                     strValue = MUtils.EnsureAlphaNumericStart(strValue)
                     If Not MUtils.StartsAlphaNumeric(strValue, 40) Then
-                        fReturn = False
+                        blnRes = False
                         If strValue.Length > 40 Then
                             strFailReason_OUT = String.Format("building address first line longer than max (40), is {0}", strValue.Length)
                         Else
@@ -252,7 +252,7 @@ Friend Class GPReaderSmallDonations
                         End If
                     End If
                 End If
-                If fReturn Then
+                If blnRes Then
                     ' The first accepted building field creates the community building, and that
                     ' is what marks the row as a building entry.
                     If objSmallDonations.ObjectCommunityBuilding Is Nothing Then
@@ -265,7 +265,7 @@ Friend Class GPReaderSmallDonations
                 If Not MUtils.StartsAlphaNumeric(strValue, 160) Then
                     strValue = MUtils.EnsureAlphaNumericStart(strValue)
                     If Not MUtils.StartsAlphaNumeric(strValue, 160) Then
-                        fReturn = False
+                        blnRes = False
                         If strValue.Length > 160 Then
                             strFailReason_OUT = String.Format("building name longer than max (160), is {0}", strValue.Length)
                         Else
@@ -273,7 +273,7 @@ Friend Class GPReaderSmallDonations
                         End If
                     End If
                 End If
-                If fReturn Then
+                If blnRes Then
                     If objSmallDonations.ObjectCommunityBuilding Is Nothing Then
                         objSmallDonations.ObjectCommunityBuilding = New CCommunityBuilding(mobjDataPersister)
                     End If
@@ -282,7 +282,7 @@ Friend Class GPReaderSmallDonations
 
             Case GPConfig.EHeaderSmallDonations.DonationsTotal
                 If Not IsNumeric(strValue) Then
-                    fReturn = False
+                    blnRes = False
                     strFailReason_OUT = "donation is not a number"
                 Else
                     Dim dblValue As Double = CDbl(strValue)
@@ -290,10 +290,10 @@ Friend Class GPReaderSmallDonations
                     ' The limit itself is allowed.
                     Select Case dblValue
                         Case Is < 0.01
-                            fReturn = False
+                            blnRes = False
                             strFailReason_OUT = "donations total must be at least £0.01"
                         Case Is > mobjConfig.AmountGASDSLimit
-                            fReturn = False
+                            blnRes = False
                             strFailReason_OUT = String.Format("donations total exceed limit ({0:f2})", mobjConfig.AmountGASDSLimit)
                         Case Else
                             objSmallDonations.Data().AmountDonation = CDec(dblValue)
@@ -302,22 +302,22 @@ Friend Class GPReaderSmallDonations
 
             Case GPConfig.EHeaderSmallDonations.DonationsEndDate
                 If Not IsDate(strValue) Then
-                    fReturn = False
+                    blnRes = False
                     strFailReason_OUT = "invalid date"
                 Else
-                    Dim dtm As Date = CDate(strValue)
+                    Dim dtmDate As Date = CDate(strValue)
 
                     ' Both bounds are inclusive.
-                    Select Case dtm
+                    Select Case dtmDate
                         Case Is > mdtmReclaimDate
-                            fReturn = False
+                            blnRes = False
                             strFailReason_OUT = String.Format("date is after the reclaim date [{0:d}]", mdtmReclaimDate)
                         Case Is < mdtmEarliestDate
-                            fReturn = False
+                            blnRes = False
                             strFailReason_OUT = String.Format("date is before {0:d}", mdtmEarliestDate)
                         Case Else
 
-                            objSmallDonations.Data().DateEnd = dtm
+                            objSmallDonations.Data().DateEnd = dtmDate
                     End Select
 
                 End If
@@ -326,7 +326,7 @@ Friend Class GPReaderSmallDonations
                 ' strValue is passed as both arguments, and whatever the call leaves in it is what
                 ' gets stored.
                 If Not MUtils.IsValidCleansePostcode(strValue, strValue) Then
-                    fReturn = False
+                    blnRes = False
                     strFailReason_OUT = "invalid postcode"
                 Else
                     If objSmallDonations.ObjectCommunityBuilding Is Nothing Then
@@ -339,7 +339,7 @@ Friend Class GPReaderSmallDonations
 
         End Select
 
-        Return fReturn
+        Return blnRes
 
     End Function
 
