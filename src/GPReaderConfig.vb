@@ -435,9 +435,7 @@ Class GPReaderConfig
 
     Private Sub ParseColumnHeader(ByVal nodCol As XmlNode, ByVal enmColumnHeaderType As EColumnHeaderType)
         'Single column. The column type is the text of the node
-        Dim enmColType As EColumnHeaderType = enmColumnHeaderType
-
-        Select Case enmColType
+        Select Case enmColumnHeaderType
             Case EColumnHeaderType.DonationFile
                 Dim enmDonations As GPConfig.EHeaderDonations = ParseColumnHeaderValueDonation(nodCol)
                 ' Unspecified is zero and means the text was not recognised, which the parse
@@ -888,7 +886,7 @@ Class GPReaderConfig
         ' Indexed directly by the enum value, so the upper bound must be at least the largest
         ' EHeaderDonations value. Adding a member with a higher value needs a larger array. The
         ' same applies to the other CheckHeaderColumn arrays.
-        Dim boolCount(11) As Boolean
+        Dim blnColumnFound(11) As Boolean
 
         With mobjConfig
             ' The donation layout is the only one that must be present: a missing or empty list is
@@ -902,118 +900,118 @@ Class GPReaderConfig
                 Select Case enmHeader
                     ' Ignore may appear any number of times, for example to skip several unused
                     ' columns. Every other type is flagged on its second appearance.
-                    Case GPConfig.EHeaderDonations.Ignore : boolCount(enmHeader) = True
+                    Case GPConfig.EHeaderDonations.Ignore : blnColumnFound(enmHeader) = True
                     Case Else
-                        If boolCount(enmHeader) Then Call Show_ErrorMessage(String.Format("There are multiple Donation file columns of type [{0}] specified", enmHeader))
-                        boolCount(enmHeader) = True
+                        If blnColumnFound(enmHeader) Then Call Show_ErrorMessage(String.Format("There are multiple Donation file columns of type [{0}] specified", enmHeader))
+                        blnColumnFound(enmHeader) = True
                 End Select
             Next
 
             'Check those which are needed
-            If Not boolCount(GPConfig.EHeaderDonations.Title) Then Call Show_ErrorMessage("There is no Title column specified for the donation extract")
-            If Not boolCount(GPConfig.EHeaderDonations.Forename) Then Call Show_ErrorMessage("There is no Forename column specified for the donation extract")
-            If Not boolCount(GPConfig.EHeaderDonations.HouseNum) Then Call Show_ErrorMessage("There is no HouseNum column specified for the donation extract")
-            If Not boolCount(GPConfig.EHeaderDonations.Address) Then Call Show_ErrorMessage("There is no Address column specified for the donation extract")
-            If Not boolCount(GPConfig.EHeaderDonations.Postcode) Then Call Show_ErrorMessage("There is no Postcode column specified for the donation extract")
-            If Not boolCount(GPConfig.EHeaderDonations.GiftDate) Then Call Show_ErrorMessage("There is no GiftDate column specified for the donation extract")
-            If Not boolCount(GPConfig.EHeaderDonations.Amount) Then Call Show_ErrorMessage("There is no Amount column specified for the donation extract")
+            If Not blnColumnFound(GPConfig.EHeaderDonations.Title) Then Call Show_ErrorMessage("There is no Title column specified for the donation extract")
+            If Not blnColumnFound(GPConfig.EHeaderDonations.Forename) Then Call Show_ErrorMessage("There is no Forename column specified for the donation extract")
+            If Not blnColumnFound(GPConfig.EHeaderDonations.HouseNum) Then Call Show_ErrorMessage("There is no HouseNum column specified for the donation extract")
+            If Not blnColumnFound(GPConfig.EHeaderDonations.Address) Then Call Show_ErrorMessage("There is no Address column specified for the donation extract")
+            If Not blnColumnFound(GPConfig.EHeaderDonations.Postcode) Then Call Show_ErrorMessage("There is no Postcode column specified for the donation extract")
+            If Not blnColumnFound(GPConfig.EHeaderDonations.GiftDate) Then Call Show_ErrorMessage("There is no GiftDate column specified for the donation extract")
+            If Not blnColumnFound(GPConfig.EHeaderDonations.Amount) Then Call Show_ErrorMessage("There is no Amount column specified for the donation extract")
 
         End With
     End Sub
 
     Private Sub CheckHeaderColumnOtherIncome()
         Dim enmHeader As GPConfig.EHeaderOtherIncome
-        Dim boolCount(5) As Boolean
+        Dim blnColumnFound(5) As Boolean
 
         With mobjConfig
             If .ListOfHeaderOtherIncome Is Nothing Then Exit Sub
 
             For Each enmHeader In .ListOfHeaderOtherIncome
                 Select Case enmHeader
-                    Case GPConfig.EHeaderOtherIncome.Ignore : boolCount(enmHeader) = True
+                    Case GPConfig.EHeaderOtherIncome.Ignore : blnColumnFound(enmHeader) = True
                     Case Else
-                        If boolCount(enmHeader) Then Call Show_ErrorMessage(String.Format("There are multiple Other Income file columns of type [{0}] specified", enmHeader))
-                        boolCount(enmHeader) = True
+                        If blnColumnFound(enmHeader) Then Call Show_ErrorMessage(String.Format("There are multiple Other Income file columns of type [{0}] specified", enmHeader))
+                        blnColumnFound(enmHeader) = True
                 End Select
             Next
 
             'Check those which are needed
-            If Not boolCount(GPConfig.EHeaderOtherIncome.Payer) Then Call Show_ErrorMessage("There is no Payer column specified for the other income extract")
-            If Not boolCount(GPConfig.EHeaderOtherIncome.IncomeDate) Then Call Show_ErrorMessage("There is no IncomeDate column specified for the other income extract")
-            If Not boolCount(GPConfig.EHeaderOtherIncome.GrossAmount) Then Call Show_ErrorMessage("There is no GrossAmount column specified for the other income extract")
-            If Not boolCount(GPConfig.EHeaderOtherIncome.TaxDeducted) Then Call Show_ErrorMessage("There is no TaxDeducted column specified for the other income extract")
+            If Not blnColumnFound(GPConfig.EHeaderOtherIncome.Payer) Then Call Show_ErrorMessage("There is no Payer column specified for the other income extract")
+            If Not blnColumnFound(GPConfig.EHeaderOtherIncome.IncomeDate) Then Call Show_ErrorMessage("There is no IncomeDate column specified for the other income extract")
+            If Not blnColumnFound(GPConfig.EHeaderOtherIncome.GrossAmount) Then Call Show_ErrorMessage("There is no GrossAmount column specified for the other income extract")
+            If Not blnColumnFound(GPConfig.EHeaderOtherIncome.TaxDeducted) Then Call Show_ErrorMessage("There is no TaxDeducted column specified for the other income extract")
 
         End With
     End Sub
 
     Private Sub CheckHeaderColumnGASDS()
         Dim enmHeader As GPConfig.EHeaderSmallDonations
-        Dim boolCount(6) As Boolean
+        Dim blnColumnFound(6) As Boolean
 
         With mobjConfig
             If .ListOfHeaderSmallDonations Is Nothing Then Exit Sub
 
             For Each enmHeader In .ListOfHeaderSmallDonations
                 Select Case enmHeader
-                    Case GPConfig.EHeaderSmallDonations.Ignore : boolCount(enmHeader) = True
+                    Case GPConfig.EHeaderSmallDonations.Ignore : blnColumnFound(enmHeader) = True
                     Case Else
-                        If boolCount(enmHeader) Then Call Show_ErrorMessage(String.Format("There are multiple columns of type [{0}] specified", enmHeader))
-                        boolCount(enmHeader) = True
+                        If blnColumnFound(enmHeader) Then Call Show_ErrorMessage(String.Format("There are multiple columns of type [{0}] specified", enmHeader))
+                        blnColumnFound(enmHeader) = True
                 End Select
             Next
 
             'Check those which are needed
-            If Not boolCount(GPConfig.EHeaderSmallDonations.BuildingName) Then Call Show_ErrorMessage("There is no BuildingName column specified for the Small Donations extract")
-            If Not boolCount(GPConfig.EHeaderSmallDonations.AddressFirstLine) Then Call Show_ErrorMessage("There is no AddressFirstLine column specified for the Small Donations extract")
-            If Not boolCount(GPConfig.EHeaderSmallDonations.Postcode) Then Call Show_ErrorMessage("There is no Postcode column specified for the Small Donations extract")
-            If Not boolCount(GPConfig.EHeaderSmallDonations.DonationsEndDate) Then Call Show_ErrorMessage("There is no DonationsEndDate column specified for the Small Donations extract")
+            If Not blnColumnFound(GPConfig.EHeaderSmallDonations.BuildingName) Then Call Show_ErrorMessage("There is no BuildingName column specified for the Small Donations extract")
+            If Not blnColumnFound(GPConfig.EHeaderSmallDonations.AddressFirstLine) Then Call Show_ErrorMessage("There is no AddressFirstLine column specified for the Small Donations extract")
+            If Not blnColumnFound(GPConfig.EHeaderSmallDonations.Postcode) Then Call Show_ErrorMessage("There is no Postcode column specified for the Small Donations extract")
+            If Not blnColumnFound(GPConfig.EHeaderSmallDonations.DonationsEndDate) Then Call Show_ErrorMessage("There is no DonationsEndDate column specified for the Small Donations extract")
 
-            If Not boolCount(GPConfig.EHeaderSmallDonations.DonationsTotal) Then Call Show_ErrorMessage("There is no DonationsTotal column specified for the Small Donations extract")
+            If Not blnColumnFound(GPConfig.EHeaderSmallDonations.DonationsTotal) Then Call Show_ErrorMessage("There is no DonationsTotal column specified for the Small Donations extract")
 
         End With
     End Sub
     Private Sub CheckHeaderColumnConnectedCharity()
         Dim enmHeader As GPConfig.EHeaderConnectedCharities
-        Dim boolCount(3) As Boolean
+        Dim blnColumnFound(3) As Boolean
 
         With mobjConfig
             If .ListOfHeaderConnectedCharities Is Nothing Then Exit Sub
 
             For Each enmHeader In .ListOfHeaderConnectedCharities
                 Select Case enmHeader
-                    Case GPConfig.EHeaderConnectedCharities.Ignore : boolCount(enmHeader) = True
+                    Case GPConfig.EHeaderConnectedCharities.Ignore : blnColumnFound(enmHeader) = True
                     Case Else
-                        If boolCount(enmHeader) Then Call Show_ErrorMessage(String.Format("There are multiple Connected Charity columns of type [{0}] specified", enmHeader))
-                        boolCount(enmHeader) = True
+                        If blnColumnFound(enmHeader) Then Call Show_ErrorMessage(String.Format("There are multiple Connected Charity columns of type [{0}] specified", enmHeader))
+                        blnColumnFound(enmHeader) = True
                 End Select
             Next
 
             'Check those which are needed
-            If Not boolCount(GPConfig.EHeaderConnectedCharities.CharityName) Then Call Show_ErrorMessage("There is no CharityName column specified for the connected charity extract")
-            If Not boolCount(GPConfig.EHeaderConnectedCharities.CharityHMRCReference) Then Call Show_ErrorMessage("There is no HMRC Reference column specified for the connected charity extract")
+            If Not blnColumnFound(GPConfig.EHeaderConnectedCharities.CharityName) Then Call Show_ErrorMessage("There is no CharityName column specified for the connected charity extract")
+            If Not blnColumnFound(GPConfig.EHeaderConnectedCharities.CharityHMRCReference) Then Call Show_ErrorMessage("There is no HMRC Reference column specified for the connected charity extract")
 
         End With
     End Sub
     Private Sub CheckHeaderColumnOverclaim()
         Dim enmHeader As GPConfig.EHeaderOverclaim
-        Dim boolCount(4) As Boolean
+        Dim blnColumnFound(4) As Boolean
 
         With mobjConfig
             If .ListOfHeaderOverclaim Is Nothing Then Exit Sub
 
             For Each enmHeader In .ListOfHeaderOverclaim
                 Select Case enmHeader
-                    Case GPConfig.EHeaderOverclaim.Ignore : boolCount(enmHeader) = True
+                    Case GPConfig.EHeaderOverclaim.Ignore : blnColumnFound(enmHeader) = True
                     Case Else
-                        If boolCount(enmHeader) Then Call Show_ErrorMessage(String.Format("There are multiple Overclaim columns of type [{0}] specified", enmHeader))
-                        boolCount(enmHeader) = True
+                        If blnColumnFound(enmHeader) Then Call Show_ErrorMessage(String.Format("There are multiple Overclaim columns of type [{0}] specified", enmHeader))
+                        blnColumnFound(enmHeader) = True
                 End Select
             Next
 
             'Check those which are needed
-            If Not boolCount(GPConfig.EHeaderOverclaim.MainDonationOverclaim) Then Call Show_ErrorMessage("There is no MainDonationOverclaim column specified for the overclaim file")
-            If Not boolCount(GPConfig.EHeaderOverclaim.GASDSOverclaim) Then Call Show_ErrorMessage("There is no GASDSOverclaim column specified for the overclaim file")
-            If Not boolCount(GPConfig.EHeaderOverclaim.Reason) Then Call Show_ErrorMessage("There is no Reason column specified for the overclaim file")
+            If Not blnColumnFound(GPConfig.EHeaderOverclaim.MainDonationOverclaim) Then Call Show_ErrorMessage("There is no MainDonationOverclaim column specified for the overclaim file")
+            If Not blnColumnFound(GPConfig.EHeaderOverclaim.GASDSOverclaim) Then Call Show_ErrorMessage("There is no GASDSOverclaim column specified for the overclaim file")
+            If Not blnColumnFound(GPConfig.EHeaderOverclaim.Reason) Then Call Show_ErrorMessage("There is no Reason column specified for the overclaim file")
 
         End With
     End Sub
