@@ -37,11 +37,11 @@ Module GPStartup
             Dim i As Integer = 0
             'Used to check that donations or correlationID is given
             Dim blnDonationsGiven As Boolean = False
-            Dim blnCorrelationWarningGiven As Boolean = False
-            Dim blnOtherIncomeWarningGiven As Boolean = False
-            Dim blnSmallDonationsWarningGiven As Boolean = False
-            Dim blnConnectedCharitiesWarningGiven As Boolean = False
-            Dim blnOverclaimAdjustmentWarningGiven As Boolean = False
+            Dim blnCorrelationIDGiven As Boolean = False
+            Dim blnOtherIncomeGiven As Boolean = False
+            Dim blnSmallDonationsGiven As Boolean = False
+            Dim blnConnectedCharitiesGiven As Boolean = False
+            Dim blnOverclaimAdjustmentGiven As Boolean = False
             Dim blnDataGiven As Boolean = False 'If true one of the data inputs has been given
 
             ' Only the first 100 arguments are read; anything beyond is dropped with no message.
@@ -71,7 +71,7 @@ Module GPStartup
                         i += 1
                         If i >= limit Then Exit Select
                         mobjConfig.CorrelationID = lstrArgs.Item(i)
-                        blnCorrelationWarningGiven = True
+                        blnCorrelationIDGiven = True
 
                     Case "-c" ' Config file defined by next argument
                         i += 1
@@ -99,25 +99,25 @@ Module GPStartup
                         i += 1
                         If i >= limit Then Exit Select
                         mobjConfig.FilenameOtherIncome = IO.Path.GetFullPath(lstrArgs.Item(i))
-                        blnOtherIncomeWarningGiven = True
+                        blnOtherIncomeGiven = True
 
                     Case "-sd"  'Small donations file defined by next argument
                         i += 1
                         If i >= limit Then Exit Select
                         mobjConfig.FilenameSmallDonations = IO.Path.GetFullPath(lstrArgs.Item(i))
-                        blnSmallDonationsWarningGiven = True
+                        blnSmallDonationsGiven = True
 
                     Case "-cc" 'Connected charities file defined by next argument
                         i += 1
                         If i >= limit Then Exit Select
                         mobjConfig.FilenameConnectedCharities = IO.Path.GetFullPath(lstrArgs.Item(i))
-                        blnConnectedCharitiesWarningGiven = True
+                        blnConnectedCharitiesGiven = True
 
                     Case "-adj" 'Overclaim adjustment file defined by the next argument
                         i += 1
                         If i >= limit Then Exit Select
                         mobjConfig.FilenameOverclaimAdjustment = IO.Path.GetFullPath(lstrArgs.Item(i))
-                        blnOverclaimAdjustmentWarningGiven = True
+                        blnOverclaimAdjustmentGiven = True
 
                     Case "/h", "-h", "/?", "-?"
                         ' Help wins over everything else: the usage is printed and the run stops,
@@ -134,15 +134,15 @@ Module GPStartup
             If i > limit Then mintErrCount += 1
 
             'Check that we have enough arguments
-            blnDataGiven = blnDonationsGiven OrElse blnOtherIncomeWarningGiven _
-                OrElse blnOverclaimAdjustmentWarningGiven _
-                OrElse blnSmallDonationsWarningGiven
+            blnDataGiven = blnDonationsGiven OrElse blnOtherIncomeGiven _
+                OrElse blnOverclaimAdjustmentGiven _
+                OrElse blnSmallDonationsGiven
 
             ' Exactly one source is allowed: a correlation ID, or at least one of the donations,
             ' other income, small donations or overclaim files. -cc does not count, so "-cc b.csv"
             ' alone is rejected, as is "-d a.csv -i X".
-            If (blnCorrelationWarningGiven AndAlso blnDataGiven) _
-                OrElse (Not blnCorrelationWarningGiven AndAlso Not blnDataGiven) Then
+            If (blnCorrelationIDGiven AndAlso blnDataGiven) _
+                OrElse (Not blnCorrelationIDGiven AndAlso Not blnDataGiven) Then
                 Console.WriteLine("One of an extract file and the CorrelationID are required")
                 ArgsError()
                 Return
@@ -163,19 +163,19 @@ Module GPStartup
                     Console.WriteLine("The donations CSV file '{0}' could not be found.", mobjConfig.FilenameDonations)
                     blnAnyFileAbsent = True
                 End If
-                If (blnOtherIncomeWarningGiven AndAlso Not IO.File.Exists(mobjConfig.FilenameOtherIncome)) Then
+                If (blnOtherIncomeGiven AndAlso Not IO.File.Exists(mobjConfig.FilenameOtherIncome)) Then
                     Console.WriteLine("The other income CSV file '{0}' could not be found.", mobjConfig.FilenameOtherIncome)
                     blnAnyFileAbsent = True
                 End If
-                If (blnSmallDonationsWarningGiven AndAlso Not IO.File.Exists(mobjConfig.FilenameSmallDonations)) Then
+                If (blnSmallDonationsGiven AndAlso Not IO.File.Exists(mobjConfig.FilenameSmallDonations)) Then
                     Console.WriteLine("The small donations CSV file '{0}' could not be found.", mobjConfig.FilenameSmallDonations)
                     blnAnyFileAbsent = True
                 End If
-                If (blnConnectedCharitiesWarningGiven AndAlso Not IO.File.Exists(mobjConfig.FilenameConnectedCharities)) Then
+                If (blnConnectedCharitiesGiven AndAlso Not IO.File.Exists(mobjConfig.FilenameConnectedCharities)) Then
                     Console.WriteLine("The connected charities CSV file '{0}' could not be found.", mobjConfig.FilenameConnectedCharities)
                     blnAnyFileAbsent = True
                 End If
-                If (blnOverclaimAdjustmentWarningGiven AndAlso Not IO.File.Exists(mobjConfig.FilenameOverclaimAdjustment)) Then
+                If (blnOverclaimAdjustmentGiven AndAlso Not IO.File.Exists(mobjConfig.FilenameOverclaimAdjustment)) Then
                     Console.WriteLine("The overclaim adjustment CSV file '{0}' could not be found.", mobjConfig.FilenameOverclaimAdjustment)
                     blnAnyFileAbsent = True
                 End If
