@@ -14,7 +14,7 @@ Friend Class CGatewayCommunicate
     ''' With a folder set, each message sent and received is written there as a file.
     ''' </summary>
     Friend FolderDebug As String
-    Friend TextTransactioIDToCheck As String
+    Friend TextTransactionIDToCheck As String
 
     Private mintMaxPollCount As Integer
     Private mobjWebProxy As Net.WebProxy

@@ -231,7 +231,7 @@ Friend Class GPManager
 			Dim blnIsWorthSending As Boolean
 			Dim blnDonationsFound As Boolean
 			Dim blnOtherIncomeFound As Boolean
-			dim lstLogMessage As String
+			dim strLogMessage As String
 			'
 			blnDonationsFound = False
 			blnOtherIncomeFound = False
@@ -251,9 +251,9 @@ Friend Class GPManager
 					decTotal = decTotal + lstGifts( intLoop).Data.AmountGift 
 				Next 
 				'
-				lstLogMessage = string.Format("{0} donations will be submitted totalling {1:c}", intUpper, decTotal)
-				mlstLogMessages.Add( lstLogMessage)
-				RaiseEvent InfoMessage(lstLogMessage)
+				strLogMessage = string.Format("{0} donations will be submitted totalling {1:c}", intUpper, decTotal)
+				mlstLogMessages.Add( strLogMessage)
+				RaiseEvent InfoMessage(strLogMessage)
 				blnIsWorthSending = True ' flag the submission is worth sending
 				blnDonationsFound = True
 			End If
@@ -269,10 +269,10 @@ Friend Class GPManager
 					decTotalTaxDeducted  =  decTotalTaxDeducted + objOtherIncome.Data.AmountTaxDeducted
 				Next 
 				'
-				lstLogMessage = String.Format( "{0} 'Other Income' items with gross amount {1:c}, tax deducted {2:c} will be submitted",
+				strLogMessage = String.Format( "{0} 'Other Income' items with gross amount {1:c}, tax deducted {2:c} will be submitted",
 					objReclaimPeriod.ListOfOtherIncome.Count,  decTotalOtherIncome, decTotalTaxDeducted )
-				mlstLogMessages.Add( lstLogMessage)
-				RaiseEvent InfoMessage(lstLogMessage)
+				mlstLogMessages.Add( strLogMessage)
+				RaiseEvent InfoMessage(strLogMessage)
 				blnIsWorthSending = True	' flag the submission is worth sending
 				blnOtherIncomeFound = True
 			End If
@@ -285,9 +285,9 @@ Friend Class GPManager
 					decTotal = decTotal + objData.Data.AmountDonation 
 				Next 
 				'
-				lstLogMessage =  string.Format("{0} small donation entries will be submitted totalling {1:c}", objReclaimPeriod.ListOfSmallDonations.Count, decTotal)
-				mlstLogMessages.Add( lstLogMessage)
-				RaiseEvent InfoMessage(lstLogMessage)
+				strLogMessage =  string.Format("{0} small donation entries will be submitted totalling {1:c}", objReclaimPeriod.ListOfSmallDonations.Count, decTotal)
+				mlstLogMessages.Add( strLogMessage)
+				RaiseEvent InfoMessage(strLogMessage)
 				blnIsWorthSending = True	' flag the submission is worth sending
 			End If
 			'check to see if there is anything to overclaim adjust
@@ -607,7 +607,7 @@ Friend Class GPManager
 			' The transaction ID to check is only passed for a DataRequest with a reclaim present.
 			If enmGatewaySubmissionType = MEnums.EGatewaySubmissionType.DataRequest AndAlso Not objReclaim Is Nothing Then
 				'provided for polling for status - see GD do DataRequest for a more detailed explanation
-				objGatewayResult.TextTransactioIDToCheck = objReclaim.Data.TransactionIDText
+				objGatewayResult.TextTransactionIDToCheck = objReclaim.Data.TransactionIDText
 			End If
 			'
 			AddHandler objGatewayResult.GatewayMessageStateChange, AddressOf HandleGatewayMessageStateChange
