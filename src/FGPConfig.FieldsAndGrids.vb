@@ -303,7 +303,7 @@ Partial Public Class FGPConfig
         If objConfig.GatewayCountMaxPoll < 3 Then objConfig.GatewayCountMaxPoll = 3
         ' The poll count is raised to at least 3 in the configuration itself before display, so a
         ' saved value of 0, 1 or 2 becomes 3.
-        NumUpDnMaxPoll.Value = CDec(objConfig.GatewayCountMaxPoll)
+        NumUpDnMaxPoll.Value = objConfig.GatewayCountMaxPoll
         CheckBCompress.Checked = objConfig.IsGatewayCompress
 
         ' This raises CheckBProxy_CheckedChanged only when the value differs from the box's
@@ -424,38 +424,38 @@ Partial Public Class FGPConfig
     ''' Fill the grid select boxes
     ''' </summary>
     Private Sub FillGridCombos()
-        Dim enumCount As GPConfig.EHeaderDonations
-        Dim enumHeaderO As GPConfig.EHeaderOtherIncome
-        Dim enumHeaderS As GPConfig.EHeaderSmallDonations
-        Dim enumHeaderCh As GPConfig.EHeaderConnectedCharities
-        Dim enumHeaderOv As GPConfig.EHeaderOverclaim
+        Dim enumHeaderDonation As GPConfig.EHeaderDonations
+        Dim enumHeaderOtherIncome As GPConfig.EHeaderOtherIncome
+        Dim enumHeaderSmallDonations As GPConfig.EHeaderSmallDonations
+        Dim enumHeaderConnectedCharities As GPConfig.EHeaderConnectedCharities
+        Dim enumHeaderOverclaim As GPConfig.EHeaderOverclaim
 
         DGTBColTypeDonation.Items.Clear()
         ' The For loop steps through the enum's underlying integers from the first member named to
         ' the last. Any value outside that range is never offered in the drop-down. If a gap
         ' exists in the range, ToString of the undefined value adds its number as an item.
-        For enumCount = GPConfig.EHeaderDonations.Title To GPConfig.EHeaderDonations.Ignore
-            DGTBColTypeDonation.Items.Add(enumCount.ToString)
+        For enumHeaderDonation = GPConfig.EHeaderDonations.Title To GPConfig.EHeaderDonations.Ignore
+            DGTBColTypeDonation.Items.Add(enumHeaderDonation.ToString)
         Next
 
         DGTBColTypeOtherIncome.Items.Clear()
-        For enumHeaderO = GPConfig.EHeaderOtherIncome.Payer To GPConfig.EHeaderOtherIncome.Ignore
-            DGTBColTypeOtherIncome.Items.Add(enumHeaderO.ToString)
+        For enumHeaderOtherIncome = GPConfig.EHeaderOtherIncome.Payer To GPConfig.EHeaderOtherIncome.Ignore
+            DGTBColTypeOtherIncome.Items.Add(enumHeaderOtherIncome.ToString)
         Next
 
         DGTBColTypeSmallDonations.Items.Clear()
-        For enumHeaderS = GPConfig.EHeaderSmallDonations.BuildingName To GPConfig.EHeaderSmallDonations.Ignore
-            DGTBColTypeSmallDonations.Items.Add(enumHeaderS.ToString)
+        For enumHeaderSmallDonations = GPConfig.EHeaderSmallDonations.BuildingName To GPConfig.EHeaderSmallDonations.Ignore
+            DGTBColTypeSmallDonations.Items.Add(enumHeaderSmallDonations.ToString)
         Next
 
         DGTBColTypeConnectedCharities.Items.Clear()
-        For enumHeaderCh = GPConfig.EHeaderConnectedCharities.CharityName To GPConfig.EHeaderConnectedCharities.Ignore
-            DGTBColTypeConnectedCharities.Items.Add(enumHeaderCh.ToString)
+        For enumHeaderConnectedCharities = GPConfig.EHeaderConnectedCharities.CharityName To GPConfig.EHeaderConnectedCharities.Ignore
+            DGTBColTypeConnectedCharities.Items.Add(enumHeaderConnectedCharities.ToString)
         Next
 
         DGTBColTypeOverclaim.Items.Clear()
-        For enumHeaderOv = GPConfig.EHeaderOverclaim.MainDonationOverclaim To GPConfig.EHeaderOverclaim.Ignore
-            DGTBColTypeOverclaim.Items.Add(enumHeaderOv.ToString)
+        For enumHeaderOverclaim = GPConfig.EHeaderOverclaim.MainDonationOverclaim To GPConfig.EHeaderOverclaim.Ignore
+            DGTBColTypeOverclaim.Items.Add(enumHeaderOverclaim.ToString)
         Next
 
     End Sub
